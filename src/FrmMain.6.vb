@@ -1,0 +1,369 @@
+Option Explicit On
+
+Imports System.Runtime.InteropServices
+Imports System.IO
+Partial Public Class FrmMain
+    Inherits Form
+
+
+
+#Region "Listen"
+
+    ''' <summary>
+    ''' Builds the raw-data report from datDatei and schDatei and saves it to ergDatei. Returns -1
+    ''' if either input file is missing; the header and the abort message then go to errDatei.
+    ''' Otherwise it returns 0.
+    ''' </summary>
+    Function Rohdatenliste(ByVal errDatei As String, ByVal ergDatei As String, ByVal datDatei As String, ByVal schDatei As String, ByVal intland As Integer, ByVal txtLand As String) As Integer
+
+        Dim kl As New List(Of TStrecke)
+        Dim fl As New List(Of String)
+        Dim txt As String = ""
+        Dim pl As New List(Of String)
+        Dim kli As New List(Of Integer)
+        Dim wegsum As Integer
+        Dim slaenge As Integer
+        Dim ptemp As Integer
+        Dim kol As Integer
+        Dim kz As Boolean, kza As Boolean
+        Dim stemp As Integer
+        Dim ttemp As Integer
+        Dim fehler As Double
+        Dim sma As Double
+        Dim ssum As Integer
+        Dim wssum As Double
+        Dim wsmax As Double
+        Dim vgl As Double
+        Dim ttest As Boolean
+        Dim nr1 As Integer, nr2 As Integer, nrd As Integer
+        Dim e As TStrecke, e1 As TStrecke, e2 As TStrecke
+        Dim gesamtstrecken As Double
+        Dim ergebnis As Integer
+        Dim viertel0 As Integer, viertel1 As Integer
+        Dim viertel00 As Integer, viertel01 As Integer, viertel02 As Integer
+        Dim vgw As Integer
+
+        fliste.Add("========================================================================================================================")
+        fliste.Add("Zalvetix (6" & Versionen.Versionsnummer & ") - Rohdatenzusammenstellung")
+        ' File.GetLastWriteTime does not throw for a missing file, so these header lines are
+        ' written before the existence checks below.
+        fliste.Add("               " & datDatei & " (" & File.GetLastWriteTime(datDatei).ToString & ")")
+        fliste.Add("               " & schDatei & " (" & File.GetLastWriteTime(schDatei).ToString & ")")
+        fliste.Add("               Fehlergrenze Ws = " & txtLand)
+        fliste.Add("========================================================================================================================")
+        ' The checks run after the header so that the error file also names both input files.
+        If File.Exists(datDatei) = False Then
+            fliste.Add("Datendatei nicht gefunden. Abbruch.")
+            fliste.Add("========================================================================================================================")
+            SaveListe(fliste, errDatei)
+            Return -1
+        End If
+        If File.Exists(schDatei) = False Then
+            fliste.Add("Schlüsseldatei nicht gefunden. Abbruch.")
+            fliste.Add("========================================================================================================================")
+            SaveListe(fliste, errDatei)
+            Return -1
+        End If
+
+        Strecken_Load(fliste, datDatei, kl)
+
+        fliste.Add("       Von            Nach          dH       S  Mg    Ws   Min..Max    Datum   Zeit  A  °C Beob Inst Paar  Linie")
+        fliste.Add("------------------------------------------------------------------------------------------------------------------------")
+        nr1 = 0
+        nr2 = 0
+        nrd = 0
+        kz = False
+        kza = False
+        slaenge = 0
+        ptemp = 0
+        wegsum = 0
+        stemp = 0
+        ttemp = 0
+        fehler = 0.0
+        sma = 0.0
+        wssum = 0.0
+        vgl = 0.0
+        gesamtstrecken = 0
+        ttest = True
+        ssum = 0
+        kol = 0
+        viertel0 = 0
+        viertel1 = 0
+        viertel00 = 0
+        viertel01 = 0
+        viertel02 = 0
+        vgw = 0
+        wsmax = 0.0
+        ' kol and gesamtstrecken count every record in kl. For example, a weg of 850 m adds 0.850
+        ' eKm.
+        For f = 0 To kl.Count - 1
+            kz = False
+            kza = False
+            e1 = kl(f)
+            ' Reset so that e2 holds an empty record whenever fewer than two runs match.
+            e2 = New TStrecke()
+            kol = kol + 1
+            gesamtstrecken = gesamtstrecken + (e1.weg / 1000.0)
+            ' Fills kli with the indices of the matching runs. The messages below treat nr2 as
+            ' runs from point 1 to point 2 and nrd as runs in the reverse direction.
+            nr1 = StreckenPaarSuche(kl, e1.apkz, e1.epkz, kli, nr2, nrd)
+            For s = 0 To kli.Count - 1
+                e = kl(kli(s))
+                e.benutzt = True
+                ' Written back so that the benutzt flag is kept even if TStrecke is a value type.
+                kl(kli(s)) = e
+                txt = e.apkz & "  " & e.epkz
+                ' dh is stored in thousandths of a metre, so 12345 prints as 12.34500. Right()
+                ' keeps only the last 11 characters, so longer values lose their leading digits.
+                txt = txt & Right("         " & Format(e.dh / 1000.0, "0.00000"), 11)
+                txt = txt & Right("         " & e.weg.ToString, 5)
+                txt = txt & Right("         " & e.genauigkeit.ToString, 4)
+                If e.messart = 3 Then
+                    txt = txt & "     Überschlag    "
+                Else
+                    txt = txt & "                   "
+                End If
+                txt = txt & Space(1) & Right("        " & e.datumstr.ToString, 8)
+                txt = txt & Space(1) & Right("        " & e.zeit.ToString, 4)
+                txt = txt & Space(2) & Right("        " & e.messart.ToString, 1)
+                ' Stored values above 50 stand for negative temperatures, so 97 prints as -3.
+                If e.lu_temperatur > 50 Then
+                    ttemp = e.lu_temperatur - 100
+                Else
+                    ttemp = e.lu_temperatur
+                End If
+                txt = txt & Space(2) & Right("        " & ttemp.ToString, 2)
+                ' This pads with zeros to four digits and keeps only the last four. For example,
+                ' 37 becomes 0037 and 123456 becomes 3456.
+                txt = txt & Space(1) & Right("00000000" & e.beobachter.ToString, 4)
+                txt = txt & Space(1) & Right("00000000" & e.instrument.ToString, 4)
+                txt = txt & Space(1) & Right("00000000" & e.la_paar.ToString, 4)
+                txt = txt & Space(1) & Right("        " & e.linie.ToString, 6)
+                fliste.Add(txt)
+                kz = True
+            Next s
+            ' Surplus runs only produce warnings; the section is still processed.
+            If nr1 > 2 Or nr2 > 1 Or nrd > 1 Then
+                If nr1 > 2 Then
+                    fliste.Add("Zu viel Messungen")
+                End If
+                If nr2 > 1 Then
+                    fliste.Add("Zu viel Messungen von Punkt 1 nach Punkt 2")
+                End If
+                If nrd > 1 Then
+                    fliste.Add("Zu viel Messungen von Punkt 2 nach Punkt 1")
+                End If
+            End If
+            ' Only the current record's genauigkeit is checked. Codes 8 and 9 are flagged when
+            ' more than one run exists.
+            If nr1 > 1 And (kl(f).genauigkeit = 8 Or kl(f).genauigkeit = 9) Then
+                fliste.Add("Zu viele Einfachmessungen")
+            End If
+            ' Only codes 1 to 4 with a single run are listed in the error file.
+            If nr1 = 1 And kl(f).genauigkeit > 0 And kl(f).genauigkeit < 5 Then
+                fliste.Add("2. Messung fehlt")
+                pl.Add(kl(f).apkz & " -> " & kl(f).epkz & " 2. Messung fehlt")
+            End If
+            ' e1 becomes the first match. With no match it stays kl(f), and the check and abort
+            ' searches below then use kl(f)'s points.
+            If nr1 > 0 Then e1 = kl(kli(0))
+            If nr1 > 1 Then e2 = kl(kli(1))
+            ' Pairs are compared only with exactly one run in each direction. ssum and the
+            ' distribution counters change only through this call.
+            If nr2 = 1 And nrd = 1 Then
+                ergebnis = StreckenVergleich(e1, e2, fehler, sma, intland, stemp, wsmax, vgl, wssum, ttest, ssum, viertel0, viertel1, viertel00, viertel01, viertel02, vgw)
+                txt = Space(30)
+                txt = txt & Right("           " & Format(fehler, "0.00000"), 11)
+                txt = txt & Right("           " & Format(sma, "0"), 5)
+                txt = txt & Right("           " & Format(stemp, "0"), 4)
+                txt = txt & Right("           " & Format(wsmax, "0"), 6)
+                ' Only result 0 prints the comparison values. For -1 and -2 no numeric line is
+                ' written, and stemp 7 suppresses the message.
+                Select Case ergebnis
+                    Case 0
+                        txt = txt & Right("           " & Format(vgl, "0"), 6)
+                        txt = txt & Right("           " & Format(wssum, "0"), 5)
+                        fliste.Add(txt)
+                        If ttest = False Then
+                            fliste.Add("Fehlergrenze überschritten")
+                        End If
+                    Case -1
+                        If stemp <> 7 Then
+                            fliste.Add("Fehlergrenze (Stelle) unbekannt")
+                        End If
+                    Case -2
+                        If stemp <> 7 Then
+                            fliste.Add("Fehlergrenze (Ordnung) unbekannt")
+                        End If
+                End Select
+            End If
+            If nr1 = 2 Then
+                If e1.genauigkeit <> e2.genauigkeit Then
+                    fliste.Add("Fehlergrenze ungleich")
+                End If
+                If e1.linie <> e2.linie Then
+                    fliste.Add("Liniennummer ungleich")
+                End If
+                ' Messart 4 on either side counts as matching any other messart.
+                If e1.messart <> e2.messart And e1.messart <> 4 And e2.messart <> 4 Then
+                    fliste.Add("Messart ungleich")
+                End If
+                ' A valid pair needs opposite directions, one forward run and one back run.
+                If e1.richtung = e2.richtung Then
+                    fliste.Add("Messrichtung gleich")
+                End If
+            End If
+            ' kli and nr1 are overwritten here, so the pair indices are no longer available after
+            ' this point.
+            nr1 = KontrollstreckenSuche(kl, e1.apkz, e1.epkz, kli)
+            If nr1 > 0 Then
+                ' kza ensures only one blank line per section, shared by the check and abort
+                ' blocks.
+                If kza = False Then
+                    fliste.Add("")
+                    kza = True
+                End If
+                For s = 0 To kli.Count - 1
+                    e = kl(kli(s))
+                    e.benutzt = True
+                    kl(kli(s)) = e
+                    txt = e.apkz & "  " & e.epkz
+                    txt = txt & Right("         " & Format(e.dh / 1000.0, "0.00000"), 11)
+                    txt = txt & Right("         " & e.weg.ToString, 5)
+                    txt = txt & Right("         " & e.genauigkeit.ToString, 4)
+                    txt = txt & "     Kontrolle     "
+                    txt = txt & Space(1) & Right("        " & e.datumstr.ToString, 8)
+                    txt = txt & Space(1) & Right("        " & e.zeit.ToString, 4)
+                    txt = txt & Space(2) & Right("        " & e.messart.ToString, 1)
+                    ' The temperature is printed as stored, without the above-50 decoding used for
+                    ' the paired runs.
+                    txt = txt & Space(2) & Right("        " & e.lu_temperatur.ToString, 2)
+                    txt = txt & Space(1) & Right("00000000" & e.beobachter.ToString, 4)
+                    txt = txt & Space(1) & Right("00000000" & e.instrument.ToString, 4)
+                    txt = txt & Space(1) & Right("00000000" & e.la_paar.ToString, 4)
+                    txt = txt & Space(1) & Right("        " & e.linie.ToString, 6)
+                    fliste.Add(txt)
+                    kz = True
+                Next s
+            End If
+            nr1 = AbbruchstreckenSuche(kl, e1.apkz, e1.epkz, kli)
+            If nr1 > 0 Then
+                If kza = False Then
+                    fliste.Add("")
+                    kza = True
+                End If
+                For s = 0 To kli.Count - 1
+                    e = kl(kli(s))
+                    e.benutzt = True
+                    kl(kli(s)) = e
+                    txt = e.apkz & "  " & e.epkz
+                    txt = txt & Right("         " & Format(e.dh / 1000.0, "0.00000"), 11)
+                    txt = txt & Right("         " & e.weg.ToString, 5)
+                    txt = txt & Right("         " & e.genauigkeit.ToString, 4)
+                    txt = txt & "     Abbruch       "
+                    txt = txt & Space(1) & Right("        " & e.datumstr.ToString, 8)
+                    txt = txt & Space(1) & Right("        " & e.zeit.ToString, 4)
+                    txt = txt & Space(2) & Right("        " & e.messart.ToString, 1)
+                    txt = txt & Space(2) & Right("        " & e.lu_temperatur.ToString, 2)
+                    txt = txt & Space(1) & Right("00000000" & e.beobachter.ToString, 4)
+                    txt = txt & Space(1) & Right("00000000" & e.instrument.ToString, 4)
+                    txt = txt & Space(1) & Right("00000000" & e.la_paar.ToString, 4)
+                    txt = txt & Space(1) & Right("        " & e.linie.ToString, 6)
+                    fliste.Add(txt)
+                    kz = True
+                Next s
+            End If
+            ' A separator is added only if this record printed any run.
+            If kz = True Then
+                fliste.Add("------------------------------------------------------------------------------------------------------------------------")
+            End If
+        Next f
+        txt = Right("         " & Format(kol, "0"), 5) & " Strecken"
+        txt = txt & " = " & Format(gesamtstrecken, "0.000") & " eKm"
+        fliste.Add(txt)
+        fliste.Add("")
+        Dim mss As Double
+        Dim mssn As Integer
+        mss = 0.0
+        mssn = 0
+        ' Kilometerfehler returns mss and mssn. With mssn = 0 no mean is printed.
+        Kilometerfehler(kl, mss, mssn)
+        If mssn > 0 Then
+            txt = Right("         " & Format(mss, "0.00"), 5)
+            txt = txt & " Mittlerer Kilometerfehler Ss (mm/Km) aus " & mssn & " Streckenpaaren"
+            fliste.Add(txt)
+        Else
+            txt = " Mittlerer Kilometerfehler Ss (mm/Km) aus " & mssn & " Streckenpaaren nicht berechnebar"
+            fliste.Add(txt)
+        End If
+        fliste.Add("")
+        ' The shares use ssum as the base. For example, viertel0 = 3 with ssum = 12 gives 25.0 %.
+        ' Because / is floating division, ssum = 0 raises no exception and the percentage prints
+        ' as NaN.
+        txt = Right("         " & Format(viertel0, "0"), 5)
+        txt = txt & " (" & Right("         " & Format(100 * viertel0 / ssum, "0.0"), 5) & " %)"
+        txt = txt & " Streckenpaar(e) innerhalb der 1. Fehlerhälfte"
+        fliste.Add(txt)
+        txt = Right("         " & Format(viertel1, "0"), 5)
+        txt = txt & " (" & Right("         " & Format(100 * viertel1 / ssum, "0.0"), 5) & " %)"
+        txt = txt & " Streckenpaar(e) innerhalb der 2. Fehlerhälfte"
+        fliste.Add(txt)
+        fliste.Add("")
+        txt = Right("         " & Format(viertel00, "0"), 5)
+        txt = txt & " (" & Right("         " & Format(100 * viertel00 / ssum, "0.0"), 5) & " %)"
+        txt = txt & " Streckenpaar(e) innerhalb der 1. Fehlerdrittel"
+        fliste.Add(txt)
+        txt = Right("         " & Format(viertel01, "0"), 5)
+        txt = txt & " (" & Right("         " & Format(100 * viertel01 / ssum, "0.0"), 5) & " %)"
+        txt = txt & " Streckenpaar(e) innerhalb der 2. Fehlerdrittel"
+        fliste.Add(txt)
+        txt = Right("         " & Format(viertel02, "0"), 5)
+        txt = txt & " (" & Right("         " & Format(100 * viertel02 / ssum, "0.0"), 5) & " %)"
+        txt = txt & " Streckenpaar(e) innerhalb der 3. Fehlerdrittel"
+        fliste.Add(txt)
+        fliste.Add("")
+        txt = Right("         " & Format(vgw, "0"), 5)
+        txt = txt & " (" & Right("         " & Format(100 * vgw / ssum, "0.0"), 5) & " %)"
+        txt = txt & " Fehlergrenzwertüberschreitung(en)"
+        fliste.Add(txt)
+        fliste.Add("------------------------------------------------------------------------------------------------------------------------")
+        fliste.Add("Verwendete Abkürzungen:")
+        fliste.Add("    Von: Anfangspunktnummer()")
+        fliste.Add("   Nach: Endpunktnummer()")
+        fliste.Add("     dH: Gemessener Höhenunterschied in Meter")
+        fliste.Add("      S: Messweg in Meter")
+        fliste.Add("     Mg: Messgenauigkeit (Fehlergrenze) verschlüsselt")
+        fliste.Add("     Ws: Widerspruch zwischen Hin- und Rückmessung (mm/10)")
+        fliste.Add("    Min: Minimal erlaubter Widerspruch Ws (mm/10)")
+        fliste.Add("    Max: Maximal erlaubter Widerspruch Ws (mm/10)")
+        fliste.Add("  Datum: Tag der Messung")
+        fliste.Add("   Zeit: Uhrzeit der Messung")
+        fliste.Add("      A: Art der Messung")
+        fliste.Add("     °C: Lufttemperatur in Grad Celsius (verschlüsselt)")
+        fliste.Add("   Beob: Vermessungsstelle und Beobachter (verschlüsselt)")
+        fliste.Add("   Inst: Instrumententyp und Nummer (verschlüsselt)")
+        fliste.Add("   Paar: Lattenpaarnummer(verschlüsselt)")
+        fliste.Add("  Linie: Nivellementliniennummer(verschlüsselt)")
+        fliste.Add("     Ss: Mittlerer Kilometerfehler in mm/Km")
+        fliste.Add("========================================================================================================================")
+        ' The report is always saved. The error file is written only when at least one section
+        ' lacks its second measurement.
+        SaveListe(fliste, ergDatei)
+        If pl.Count > 0 Then
+            ' Insert(0) puts lines in reverse, so the result reads separator, title, separator.
+            pl.Insert(0, "========================================================================================================================")
+            pl.Insert(0, "Zalvetix (" & Versionen.Versionsnummer & ") - Fehlerdatei")
+            pl.Insert(0, "========================================================================================================================")
+            SaveListe(pl, errDatei)
+        End If
+        Return 0
+
+    End Function
+
+#End Region
+
+
+
+
+
+End Class
