@@ -6,15 +6,12 @@ Imports System.Math
 Partial Public Class FrmMain
     Inherits System.Windows.Forms.Form
 
-    Private dliste As List(Of TStrecke)
-    Private sliste As List(Of TSchltab)
-    Private fliste As List(Of String)
     Public Sub Strecken_Load(ByRef fliste As List(Of String), datei As String, ByRef dliste As List(Of TStrecke))
         Dim dz As New TStrecke
         ' A missing file returns silently without adding to fliste.
         If System.IO.File.Exists(datei) = False Then Return
 
-        Dim myencoding As System.Text.Encoding = System.Text.Encoding.GetEncoding(1251)
+        Dim myencoding As System.Text.Encoding = System.Text.Encoding.GetEncoding(1252)
         Dim lines() As String = System.IO.File.ReadAllLines(datei, myencoding)
         Dim zeile As Integer = 0
 
@@ -198,7 +195,7 @@ Partial Public Class FrmMain
         If System.IO.File.Exists(datei) = False Then Return
         If System.IO.File.Exists(datei) = False Then Return
 
-        Dim myencoding As System.Text.Encoding = System.Text.Encoding.GetEncoding(1251)
+        Dim myencoding As System.Text.Encoding = System.Text.Encoding.GetEncoding(1252)
         Dim lines() As String = System.IO.File.ReadAllLines(datei, myencoding)
         Dim zeile As Integer = 0
 
@@ -290,7 +287,7 @@ Partial Public Class FrmMain
                 CN.Connect(datei, "Microsoft.ACE.OLEDB.12.0", "")
 
                 ' The export target path db2tmp is passed along and read below as UTF-8, unlike
-                ' the 1251 encoding of the other loaders.
+                ' the 1252 encoding of the other loaders.
                 CN.LinivSchluesseldatei(CN.con, zeiletext, -1, lstr, db2tmp)
             Else
                 db2tmp = datei

@@ -1,59 +1,6 @@
 Partial Public Class FrmMain
     Inherits System.Windows.Forms.Form
 
-    Friend WithEvents ToolStripButton2 As System.Windows.Forms.ToolStripButton
-    Friend WithEvents ToolStripButton3 As System.Windows.Forms.ToolStripButton
-    Friend WithEvents ToolStripButton5 As System.Windows.Forms.ToolStripButton
-    Friend WithEvents ToolStripButton6 As System.Windows.Forms.ToolStripButton
-    Friend WithEvents ToolStripButton7 As System.Windows.Forms.ToolStripButton
-    Friend WithEvents ToolStripButton8 As System.Windows.Forms.ToolStripButton
-    Friend WithEvents ToolStripButton9 As System.Windows.Forms.ToolStripButton
-    Friend WithEvents mBearbeitenUmsetzen As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents mBearbeitenTestTag As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents mBearbeitenZuordnung As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents mBearbeitenTest As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents mBearbeitenHae As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents mBearbeitenRoh As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents mBearbeitenLvz As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents mBearbeitenWob As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents mVerfahren0 As System.Windows.Forms.ToolStripSeparator
-    Friend WithEvents mVerfahren1 As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents mVerfahren2 As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents mVerfahren3 As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents mVerfahren4 As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents mVerfahren5 As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents mVerfahren6 As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents mVerfahren7 As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents mVerfahren8 As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents mVerfahren9 As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents txtMessdatendatei As System.Windows.Forms.TextBox
-    Friend WithEvents txtLinienverlaufsdatei As System.Windows.Forms.TextBox
-    Friend WithEvents mDateiDat As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents mDateiLin As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents mDateiTest As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents mDateiHae As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents mDateiRoh As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents mDateiLvz As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents mDateiWoc As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents mDateiPunktliste As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents mDateiErr As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents cmbLand As System.Windows.Forms.ComboBox
-    Friend WithEvents mBearbeitenTestLin As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents ToolStripButton11 As System.Windows.Forms.ToolStripButton
-    Friend WithEvents ToolStripButton12 As System.Windows.Forms.ToolStripButton
-    Friend WithEvents mBearbeitenTagesdatenAuswerten As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents ToolStripButton13 As System.Windows.Forms.ToolStripButton
-    Friend WithEvents ToolStripButton14 As System.Windows.Forms.ToolStripButton
-    Friend WithEvents ToolStripButton15 As System.Windows.Forms.ToolStripButton
-    Friend WithEvents txtVerzeichnis As System.Windows.Forms.TextBox
-
-    ''' <summary>
-    ''' Recent project files, kept at nine entries: index 0 maps to mVerfahren1 and index 8 to
-    ''' mVerfahren9.
-    ''' </summary>
-    Dim verfahren As List(Of String)
-    Dim VerfahrenInidatei As String
-
     Function Schltab_Fehlergrenze_Text(ByVal sliste As List(Of TSchltab), ByVal index As Integer) As String
         '------------------------------------------------------------------------------------------------------------------------
         'Fehlergrenze

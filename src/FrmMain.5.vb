@@ -27,6 +27,7 @@ Partial Public Class FrmMain
         Dim verbinder As List(Of String)
         '________________________________________________________________
         fliste.Clear()
+        dliste.Clear()
 
         If Not System.IO.File.Exists(datDatei) Then
             fliste.Add("Datendatei nicht gefunden. Abbruch.")
@@ -328,6 +329,7 @@ Partial Public Class FrmMain
             Return -1
         End If
         '____________________________________
+        dliste.Clear()
         Call Strecken_Load(fliste, datDatei, dliste)
 
         Call Headerdatenliste(fliste, dliste, sliste)

@@ -44,7 +44,7 @@ Partial Public Class FrmMain
         Dim vgw As Integer
 
         fliste.Add("========================================================================================================================")
-        fliste.Add("Zalvetix (6" & Versionen.Versionsnummer & ") - Rohdatenzusammenstellung")
+        fliste.Add("Zalvetix (" & Versionen.Versionsnummer & ") - Rohdatenzusammenstellung")
         ' File.GetLastWriteTime does not throw for a missing file, so these header lines are
         ' written before the existence checks below.
         fliste.Add("               " & datDatei & " (" & File.GetLastWriteTime(datDatei).ToString & ")")
@@ -115,30 +115,30 @@ Partial Public Class FrmMain
                 txt = e.apkz & "  " & e.epkz
                 ' dh is stored in thousandths of a metre, so 12345 prints as 12.34500. Right()
                 ' keeps only the last 11 characters, so longer values lose their leading digits.
-                txt = txt & Right("         " & Format(e.dh / 1000.0, "0.00000"), 11)
-                txt = txt & Right("         " & e.weg.ToString, 5)
-                txt = txt & Right("         " & e.genauigkeit.ToString, 4)
+                txt = txt & Strings.Right("         " & Format(e.dh / 1000.0, "0.00000"), 11)
+                txt = txt & Strings.Right("         " & e.weg.ToString, 5)
+                txt = txt & Strings.Right("         " & e.genauigkeit.ToString, 4)
                 If e.messart = 3 Then
                     txt = txt & "     Überschlag    "
                 Else
                     txt = txt & "                   "
                 End If
-                txt = txt & Space(1) & Right("        " & e.datumstr.ToString, 8)
-                txt = txt & Space(1) & Right("        " & e.zeit.ToString, 4)
-                txt = txt & Space(2) & Right("        " & e.messart.ToString, 1)
+                txt = txt & Space(1) & Strings.Right("        " & e.datumstr.ToString, 8)
+                txt = txt & Space(1) & Strings.Right("        " & e.zeit.ToString, 4)
+                txt = txt & Space(2) & Strings.Right("        " & e.messart.ToString, 1)
                 ' Stored values above 50 stand for negative temperatures, so 97 prints as -3.
                 If e.lu_temperatur > 50 Then
                     ttemp = e.lu_temperatur - 100
                 Else
                     ttemp = e.lu_temperatur
                 End If
-                txt = txt & Space(2) & Right("        " & ttemp.ToString, 2)
+                txt = txt & Space(2) & Strings.Right("        " & ttemp.ToString, 2)
                 ' This pads with zeros to four digits and keeps only the last four. For example,
                 ' 37 becomes 0037 and 123456 becomes 3456.
-                txt = txt & Space(1) & Right("00000000" & e.beobachter.ToString, 4)
-                txt = txt & Space(1) & Right("00000000" & e.instrument.ToString, 4)
-                txt = txt & Space(1) & Right("00000000" & e.la_paar.ToString, 4)
-                txt = txt & Space(1) & Right("        " & e.linie.ToString, 6)
+                txt = txt & Space(1) & Strings.Right("00000000" & e.beobachter.ToString, 4)
+                txt = txt & Space(1) & Strings.Right("00000000" & e.instrument.ToString, 4)
+                txt = txt & Space(1) & Strings.Right("00000000" & e.la_paar.ToString, 4)
+                txt = txt & Space(1) & Strings.Right("        " & e.linie.ToString, 6)
                 fliste.Add(txt)
                 kz = True
             Next s
@@ -173,16 +173,16 @@ Partial Public Class FrmMain
             If nr2 = 1 And nrd = 1 Then
                 ergebnis = StreckenVergleich(e1, e2, fehler, sma, intland, stemp, wsmax, vgl, wssum, ttest, ssum, viertel0, viertel1, viertel00, viertel01, viertel02, vgw)
                 txt = Space(30)
-                txt = txt & Right("           " & Format(fehler, "0.00000"), 11)
-                txt = txt & Right("           " & Format(sma, "0"), 5)
-                txt = txt & Right("           " & Format(stemp, "0"), 4)
-                txt = txt & Right("           " & Format(wsmax, "0"), 6)
+                txt = txt & Strings.Right("           " & Format(fehler, "0.00000"), 11)
+                txt = txt & Strings.Right("           " & Format(sma, "0"), 5)
+                txt = txt & Strings.Right("           " & Format(stemp, "0"), 4)
+                txt = txt & Strings.Right("           " & Format(wsmax, "0"), 6)
                 ' Only result 0 prints the comparison values. For -1 and -2 no numeric line is
                 ' written, and stemp 7 suppresses the message.
                 Select Case ergebnis
                     Case 0
-                        txt = txt & Right("           " & Format(vgl, "0"), 6)
-                        txt = txt & Right("           " & Format(wssum, "0"), 5)
+                        txt = txt & Strings.Right("           " & Format(vgl, "0"), 6)
+                        txt = txt & Strings.Right("           " & Format(wssum, "0"), 5)
                         fliste.Add(txt)
                         If ttest = False Then
                             fliste.Add("Fehlergrenze überschritten")
@@ -228,20 +228,20 @@ Partial Public Class FrmMain
                     e.benutzt = True
                     kl(kli(s)) = e
                     txt = e.apkz & "  " & e.epkz
-                    txt = txt & Right("         " & Format(e.dh / 1000.0, "0.00000"), 11)
-                    txt = txt & Right("         " & e.weg.ToString, 5)
-                    txt = txt & Right("         " & e.genauigkeit.ToString, 4)
+                    txt = txt & Strings.Right("         " & Format(e.dh / 1000.0, "0.00000"), 11)
+                    txt = txt & Strings.Right("         " & e.weg.ToString, 5)
+                    txt = txt & Strings.Right("         " & e.genauigkeit.ToString, 4)
                     txt = txt & "     Kontrolle     "
-                    txt = txt & Space(1) & Right("        " & e.datumstr.ToString, 8)
-                    txt = txt & Space(1) & Right("        " & e.zeit.ToString, 4)
-                    txt = txt & Space(2) & Right("        " & e.messart.ToString, 1)
+                    txt = txt & Space(1) & Strings.Right("        " & e.datumstr.ToString, 8)
+                    txt = txt & Space(1) & Strings.Right("        " & e.zeit.ToString, 4)
+                    txt = txt & Space(2) & Strings.Right("        " & e.messart.ToString, 1)
                     ' The temperature is printed as stored, without the above-50 decoding used for
                     ' the paired runs.
-                    txt = txt & Space(2) & Right("        " & e.lu_temperatur.ToString, 2)
-                    txt = txt & Space(1) & Right("00000000" & e.beobachter.ToString, 4)
-                    txt = txt & Space(1) & Right("00000000" & e.instrument.ToString, 4)
-                    txt = txt & Space(1) & Right("00000000" & e.la_paar.ToString, 4)
-                    txt = txt & Space(1) & Right("        " & e.linie.ToString, 6)
+                    txt = txt & Space(2) & Strings.Right("        " & e.lu_temperatur.ToString, 2)
+                    txt = txt & Space(1) & Strings.Right("00000000" & e.beobachter.ToString, 4)
+                    txt = txt & Space(1) & Strings.Right("00000000" & e.instrument.ToString, 4)
+                    txt = txt & Space(1) & Strings.Right("00000000" & e.la_paar.ToString, 4)
+                    txt = txt & Space(1) & Strings.Right("        " & e.linie.ToString, 6)
                     fliste.Add(txt)
                     kz = True
                 Next s
@@ -257,18 +257,18 @@ Partial Public Class FrmMain
                     e.benutzt = True
                     kl(kli(s)) = e
                     txt = e.apkz & "  " & e.epkz
-                    txt = txt & Right("         " & Format(e.dh / 1000.0, "0.00000"), 11)
-                    txt = txt & Right("         " & e.weg.ToString, 5)
-                    txt = txt & Right("         " & e.genauigkeit.ToString, 4)
+                    txt = txt & Strings.Right("         " & Format(e.dh / 1000.0, "0.00000"), 11)
+                    txt = txt & Strings.Right("         " & e.weg.ToString, 5)
+                    txt = txt & Strings.Right("         " & e.genauigkeit.ToString, 4)
                     txt = txt & "     Abbruch       "
-                    txt = txt & Space(1) & Right("        " & e.datumstr.ToString, 8)
-                    txt = txt & Space(1) & Right("        " & e.zeit.ToString, 4)
-                    txt = txt & Space(2) & Right("        " & e.messart.ToString, 1)
-                    txt = txt & Space(2) & Right("        " & e.lu_temperatur.ToString, 2)
-                    txt = txt & Space(1) & Right("00000000" & e.beobachter.ToString, 4)
-                    txt = txt & Space(1) & Right("00000000" & e.instrument.ToString, 4)
-                    txt = txt & Space(1) & Right("00000000" & e.la_paar.ToString, 4)
-                    txt = txt & Space(1) & Right("        " & e.linie.ToString, 6)
+                    txt = txt & Space(1) & Strings.Right("        " & e.datumstr.ToString, 8)
+                    txt = txt & Space(1) & Strings.Right("        " & e.zeit.ToString, 4)
+                    txt = txt & Space(2) & Strings.Right("        " & e.messart.ToString, 1)
+                    txt = txt & Space(2) & Strings.Right("        " & e.lu_temperatur.ToString, 2)
+                    txt = txt & Space(1) & Strings.Right("00000000" & e.beobachter.ToString, 4)
+                    txt = txt & Space(1) & Strings.Right("00000000" & e.instrument.ToString, 4)
+                    txt = txt & Space(1) & Strings.Right("00000000" & e.la_paar.ToString, 4)
+                    txt = txt & Space(1) & Strings.Right("        " & e.linie.ToString, 6)
                     fliste.Add(txt)
                     kz = True
                 Next s
@@ -278,7 +278,7 @@ Partial Public Class FrmMain
                 fliste.Add("------------------------------------------------------------------------------------------------------------------------")
             End If
         Next f
-        txt = Right("         " & Format(kol, "0"), 5) & " Strecken"
+        txt = Strings.Right("         " & Format(kol, "0"), 5) & " Strecken"
         txt = txt & " = " & Format(gesamtstrecken, "0.000") & " eKm"
         fliste.Add(txt)
         fliste.Add("")
@@ -289,7 +289,7 @@ Partial Public Class FrmMain
         ' Kilometerfehler returns mss and mssn. With mssn = 0 no mean is printed.
         Kilometerfehler(kl, mss, mssn)
         If mssn > 0 Then
-            txt = Right("         " & Format(mss, "0.00"), 5)
+            txt = Strings.Right("         " & Format(mss, "0.00"), 5)
             txt = txt & " Mittlerer Kilometerfehler Ss (mm/Km) aus " & mssn & " Streckenpaaren"
             fliste.Add(txt)
         Else
@@ -300,30 +300,30 @@ Partial Public Class FrmMain
         ' The shares use ssum as the base. For example, viertel0 = 3 with ssum = 12 gives 25.0 %.
         ' Because / is floating division, ssum = 0 raises no exception and the percentage prints
         ' as NaN.
-        txt = Right("         " & Format(viertel0, "0"), 5)
-        txt = txt & " (" & Right("         " & Format(100 * viertel0 / ssum, "0.0"), 5) & " %)"
+        txt = Strings.Right("         " & Format(viertel0, "0"), 5)
+        txt = txt & " (" & Strings.Right("         " & Format(100 * viertel0 / ssum, "0.0"), 5) & " %)"
         txt = txt & " Streckenpaar(e) innerhalb der 1. Fehlerhälfte"
         fliste.Add(txt)
-        txt = Right("         " & Format(viertel1, "0"), 5)
-        txt = txt & " (" & Right("         " & Format(100 * viertel1 / ssum, "0.0"), 5) & " %)"
+        txt = Strings.Right("         " & Format(viertel1, "0"), 5)
+        txt = txt & " (" & Strings.Right("         " & Format(100 * viertel1 / ssum, "0.0"), 5) & " %)"
         txt = txt & " Streckenpaar(e) innerhalb der 2. Fehlerhälfte"
         fliste.Add(txt)
         fliste.Add("")
-        txt = Right("         " & Format(viertel00, "0"), 5)
-        txt = txt & " (" & Right("         " & Format(100 * viertel00 / ssum, "0.0"), 5) & " %)"
+        txt = Strings.Right("         " & Format(viertel00, "0"), 5)
+        txt = txt & " (" & Strings.Right("         " & Format(100 * viertel00 / ssum, "0.0"), 5) & " %)"
         txt = txt & " Streckenpaar(e) innerhalb der 1. Fehlerdrittel"
         fliste.Add(txt)
-        txt = Right("         " & Format(viertel01, "0"), 5)
-        txt = txt & " (" & Right("         " & Format(100 * viertel01 / ssum, "0.0"), 5) & " %)"
+        txt = Strings.Right("         " & Format(viertel01, "0"), 5)
+        txt = txt & " (" & Strings.Right("         " & Format(100 * viertel01 / ssum, "0.0"), 5) & " %)"
         txt = txt & " Streckenpaar(e) innerhalb der 2. Fehlerdrittel"
         fliste.Add(txt)
-        txt = Right("         " & Format(viertel02, "0"), 5)
-        txt = txt & " (" & Right("         " & Format(100 * viertel02 / ssum, "0.0"), 5) & " %)"
+        txt = Strings.Right("         " & Format(viertel02, "0"), 5)
+        txt = txt & " (" & Strings.Right("         " & Format(100 * viertel02 / ssum, "0.0"), 5) & " %)"
         txt = txt & " Streckenpaar(e) innerhalb der 3. Fehlerdrittel"
         fliste.Add(txt)
         fliste.Add("")
-        txt = Right("         " & Format(vgw, "0"), 5)
-        txt = txt & " (" & Right("         " & Format(100 * vgw / ssum, "0.0"), 5) & " %)"
+        txt = Strings.Right("         " & Format(vgw, "0"), 5)
+        txt = txt & " (" & Strings.Right("         " & Format(100 * vgw / ssum, "0.0"), 5) & " %)"
         txt = txt & " Fehlergrenzwertüberschreitung(en)"
         fliste.Add(txt)
         fliste.Add("------------------------------------------------------------------------------------------------------------------------")

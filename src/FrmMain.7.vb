@@ -311,6 +311,7 @@ Partial Public Class FrmMain
                 If istknotenliste.Count > 0 Then
                     For iart1 = 0 To istknotenliste.Count - 1
                         strecke = streckenliste.Item(istknotenliste(iart1))
+                        strecke.benutzt = True : streckenliste.Item(istknotenliste(iart1)) = strecke
                         If strecke.apkz = pkz1 And strecke.epkz = pkz2 Then
                             suchstring = Space(14)
                             suchstring = suchstring & Strings.Right(Space(99) & Format(strecke.weg, "0"), 6)

@@ -3,10 +3,6 @@ Imports Zalvetix.modGlobal
 Partial Public Class FrmMain
   Inherits System.Windows.Forms.Form
 
-  Friend WithEvents diaOpen As System.Windows.Forms.OpenFileDialog
-  Friend WithEvents diaSave As System.Windows.Forms.SaveFileDialog
-  Friend WithEvents cmbFehlergrenzeSchleife As System.Windows.Forms.ComboBox
-
   Public Function Wochenbericht(errDatei As String, datDatei As String, schDatei As String) As Integer
     Dim arliste As New List(Of TStrecke)            '! Liste der Strecken
     Dim beobliste As New List(Of String)
@@ -351,7 +347,7 @@ Partial Public Class FrmMain
 
   End Sub
 
-  Private Sub TxtMessdatendatei_TextChanged(sender As Object, e As EventArgs)
+  Private Sub TxtMessdatendatei_TextChanged(sender As Object, e As EventArgs) Handles txtMessdatendatei.TextChanged
     If IO.File.Exists(txtMessdatendatei.Text) Then
       txtMessdatendatei.BackColor = Color.White
       ' The generate button is enabled only while both the data file and the route file exist. The
@@ -367,7 +363,7 @@ Partial Public Class FrmMain
     End If
   End Sub
 
-  Private Sub TxtLinienverlaufsdatei_TextChanged(sender As Object, e As EventArgs)
+  Private Sub TxtLinienverlaufsdatei_TextChanged(sender As Object, e As EventArgs) Handles txtLinienverlaufsdatei.TextChanged
     If IO.File.Exists(txtLinienverlaufsdatei.Text) Then
       txtLinienverlaufsdatei.BackColor = Color.White
       If IO.File.Exists(txtMessdatendatei.Text) Then
@@ -381,7 +377,7 @@ Partial Public Class FrmMain
     End If
   End Sub
 
-  Private Sub CmdBrowseMessdatendatei_Click(sender As Object, e As EventArgs)
+  Private Sub CmdBrowseMessdatendatei_Click(sender As Object, e As EventArgs) Handles cmdBrowseMessdatendatei.Click
     diaOpen.Title = "Datendatei auswählen"
     diaOpen.Filter = "Datendateien (*.dat)|*.dat|Alle Dateien (*.*)|*.*"
     diaOpen.FilterIndex = 0
@@ -394,7 +390,7 @@ Partial Public Class FrmMain
     End If
   End Sub
 
-  Private Sub CmdBrowseLinienverlaufsdatei_Click(sender As Object, e As EventArgs)
+  Private Sub CmdBrowseLinienverlaufsdatei_Click(sender As Object, e As EventArgs) Handles cmdBrowseLinienverlaufsdatei.Click
     diaOpen.Title = "Linienverlaufsdatei auswählen"
     diaOpen.Filter = "Datendateien (*.lin)|*.lin|Alle Dateien (*.*)|*.*"
     diaOpen.FilterIndex = 0
@@ -406,7 +402,7 @@ Partial Public Class FrmMain
     End If
   End Sub
 
-  Private Sub MVerfahrenOeffnen_Click(sender As Object, e As EventArgs)
+  Private Sub MVerfahrenOeffnen_Click(sender As Object, e As EventArgs) Handles mVerfahrenOeffnen.Click, ToolStripButton1.Click
     diaOpen.Title = "Verfahrensdatei auswählen"
     diaOpen.Filter = "Verfahrensdateien (*.ini)|*.ini|Alle Dateien (*.*)|*.*"
     diaOpen.FilterIndex = 0
@@ -424,7 +420,7 @@ Partial Public Class FrmMain
     End If
   End Sub
 
-  Private Sub MVerfahrenNeu_Click(sender As Object, e As EventArgs)
+  Private Sub MVerfahrenNeu_Click(sender As Object, e As EventArgs) Handles mVerfahrenNeu.Click, ToolStripButton10.Click
     Verfahren_Aus()
     txtVerzeichnis.Text = ""
     cmbLand.Text = ""
@@ -438,7 +434,7 @@ Partial Public Class FrmMain
                     "Neues Verfahren")
   End Sub
 
-  Private Sub MVerfahrenSpeichern_Click(sender As Object, e As EventArgs)
+  Private Sub MVerfahrenSpeichern_Click(sender As Object, e As EventArgs) Handles mVerfahrenSpeichern.Click, ToolStripButton4.Click
     diaSave.Title = "Verfahrensdatei auswählen"
     diaSave.Filter = "Verfahrensdateien (*.ini)|*.ini|Alle Dateien (*.*)|*.*"
     diaSave.FilterIndex = 0
@@ -455,59 +451,59 @@ Partial Public Class FrmMain
     End If
   End Sub
 
-  Private Sub MVerfahren1_Click(sender As Object, e As EventArgs)
+  Private Sub MVerfahren1_Click(sender As Object, e As EventArgs) Handles mVerfahren1.Click
     ' Menu entries 1 to 9 read indices 0 to 8. verfahren must hold at least that many entries, or
     ' the click throws.
     Verfahren_Set(verfahren(0))
   End Sub
 
-  Private Sub MVerfahren2_Click(sender As Object, e As EventArgs)
+  Private Sub MVerfahren2_Click(sender As Object, e As EventArgs) Handles mVerfahren2.Click
     Verfahren_Set(verfahren(1))
   End Sub
 
-  Private Sub MVerfahren3_Click(sender As Object, e As EventArgs)
+  Private Sub MVerfahren3_Click(sender As Object, e As EventArgs) Handles mVerfahren3.Click
     Verfahren_Set(verfahren(2))
   End Sub
 
-  Private Sub MVerfahren4_Click(sender As Object, e As EventArgs)
+  Private Sub MVerfahren4_Click(sender As Object, e As EventArgs) Handles mVerfahren4.Click
     Verfahren_Set(verfahren(3))
   End Sub
 
-  Private Sub MVerfahren5_Click(sender As Object, e As EventArgs)
+  Private Sub MVerfahren5_Click(sender As Object, e As EventArgs) Handles mVerfahren5.Click
     Verfahren_Set(verfahren(4))
   End Sub
 
-  Private Sub MVerfahren6_Click(sender As Object, e As EventArgs)
+  Private Sub MVerfahren6_Click(sender As Object, e As EventArgs) Handles mVerfahren6.Click
     Verfahren_Set(verfahren(5))
   End Sub
 
-  Private Sub MVerfahren7_Click(sender As Object, e As EventArgs)
+  Private Sub MVerfahren7_Click(sender As Object, e As EventArgs) Handles mVerfahren7.Click
     Verfahren_Set(verfahren(6))
   End Sub
 
-  Private Sub MVerfahren8_Click(sender As Object, e As EventArgs)
+  Private Sub MVerfahren8_Click(sender As Object, e As EventArgs) Handles mVerfahren8.Click
     Verfahren_Set(verfahren(7))
   End Sub
 
-  Private Sub MVerfahren9_Click(sender As Object, e As EventArgs)
+  Private Sub MVerfahren9_Click(sender As Object, e As EventArgs) Handles mVerfahren9.Click
     Verfahren_Set(verfahren(8))
   End Sub
 
-  Private Sub MVerfahrenBeenden_Click(sender As Object, e As EventArgs)
+  Private Sub MVerfahrenBeenden_Click(sender As Object, e As EventArgs) Handles mVerfahrenBeenden.Click
     Application.Exit()
   End Sub
 
-  Private Sub MBearbeitenUmsetzen_Click(sender As Object, e As EventArgs)
+  Private Sub MBearbeitenUmsetzen_Click(sender As Object, e As EventArgs) Handles mBearbeitenUmsetzen.Click, ToolStripButton2.Click
     My.Forms.FrmUniform.ShowDialog()
   End Sub
 
-  Private Sub MBearbeitenZuordnung_Click(sender As Object, e As EventArgs)
+  Private Sub MBearbeitenZuordnung_Click(sender As Object, e As EventArgs) Handles mBearbeitenZuordnung.Click, ToolStripButton3.Click
     My.Forms.FrmZuordnung.txtQuelldatei.Text = txtVerzeichnis.Text
     My.Forms.FrmZuordnung.txtZielverzeichnis.Text = txtVerzeichnis.Text
     My.Forms.FrmZuordnung.ShowDialog()
   End Sub
 
-  Private Sub MBearbeitenTagesdatenAuswerten_Click(sender As Object, e As EventArgs)
+  Private Sub MBearbeitenTagesdatenAuswerten_Click(sender As Object, e As EventArgs) Handles mBearbeitenTagesdatenAuswerten.Click, ToolStripButton12.Click
     Dim schlDatei As String = gOptionen.Schlüsseldatei
     Dim datDatei As String = ""
     Dim errDatei As String
@@ -560,7 +556,7 @@ Partial Public Class FrmMain
     End If
   End Sub
 
-  Private Sub MBearbeitenTestTag_Click(sender As Object, e As EventArgs)
+  Private Sub MBearbeitenTestTag_Click(sender As Object, e As EventArgs) Handles mBearbeitenTestTag.Click, ToolStripButton8.Click
     Dim datDatei As String = ""
     Dim fehlerDatei As String = ""
     Dim schlDatei As String = gOptionen.Schlüsseldatei
@@ -583,10 +579,10 @@ Partial Public Class FrmMain
     End If
   End Sub
 
-  Private Sub MBearbeitenTest_Click(sender As Object, e As EventArgs)
+  Private Sub MBearbeitenTest_Click(sender As Object, e As EventArgs) Handles mBearbeitenTest.Click
     Dim schlDatei As String = gOptionen.Schlüsseldatei
     Dim datDatei As String = txtMessdatendatei.Text
-    Dim errDatei As String = IO.Path.GetDirectoryName(datDatei) & "\" & IO.Path.GetFileNameWithoutExtension(datDatei) & ".err.txt"
+    Dim errDatei As String = IO.Path.GetDirectoryName(datDatei) & "\" & IO.Path.GetFileNameWithoutExtension(datDatei) & ".tst.txt"
 
     Cursor = Cursors.WaitCursor
     If TestDAT(errDatei, datDatei, schlDatei) = 0 Then
@@ -599,10 +595,11 @@ Partial Public Class FrmMain
     Schltab_Kill()
   End Sub
 
-  Private Sub MBearbeitenTestLin_Click(sender As Object, e As EventArgs)
+  Private Sub MBearbeitenTestLin_Click(sender As Object, e As EventArgs) Handles mBearbeitenTestLin.Click
     Dim linDatei As String = txtLinienverlaufsdatei.Text
     Dim errDatei As String = IO.Path.GetDirectoryName(linDatei) & "\" & IO.Path.GetFileNameWithoutExtension(linDatei) & ".err.txt"
     Cursor = Cursors.WaitCursor
+    fliste.Clear()
     ' This route-file test does not use the key file, so no Schltab_Kill follows.
     If TestLIN(errDatei, linDatei) = 0 Then
       Cursor = Cursors.Default
@@ -613,7 +610,7 @@ Partial Public Class FrmMain
     End If
   End Sub
 
-  Private Sub MBearbeitenHae_Click(sender As Object, e As EventArgs)
+  Private Sub MBearbeitenHae_Click(sender As Object, e As EventArgs) Handles mBearbeitenHae.Click
     Dim schlDatei As String = gOptionen.Schlüsseldatei
     Dim datDatei As String = txtMessdatendatei.Text
     Dim errDatei As String = IO.Path.GetDirectoryName(datDatei) & "\" & IO.Path.GetFileNameWithoutExtension(datDatei) & ".err.txt"
@@ -631,7 +628,7 @@ Partial Public Class FrmMain
     Schltab_Kill()
   End Sub
 
-  Private Sub MBearbeitenRoh_Click(sender As Object, e As EventArgs)
+  Private Sub MBearbeitenRoh_Click(sender As Object, e As EventArgs) Handles mBearbeitenRoh.Click, ToolStripButton13.Click
     Dim schlDatei As String = gOptionen.Schlüsseldatei
     Dim datDatei As String = txtMessdatendatei.Text
     Dim errDatei As String

@@ -15,17 +15,12 @@ Partial Public Class FrmMain
         End Try
     End Sub
 
-    'Wird vom Windows Form-Designer benötigt.
-    Private components As System.ComponentModel.IContainer
-
-    Friend WithEvents diaDire As System.Windows.Forms.FolderBrowserDialog
-
 #Region "Menüeinträge"
 
     'Datei bearbeiten
 #Region "Datei bearbeiten"
 #Region "MBearbeitenLvz_Click()"
-    Private Sub MBearbeitenLvz_Click(sender As Object, e As EventArgs)
+    Private Sub MBearbeitenLvz_Click(sender As Object, e As EventArgs) Handles mBearbeitenLvz.Click, ToolStripButton14.Click
         'Eine DAT mit Liste der Ordnungen mit zugehörigen Linienverlaufsdateien erzeugen.
 
         Dim strSlfDat As String = gOptionen.Schlüsseldatei
@@ -78,7 +73,7 @@ Partial Public Class FrmMain
 #End Region
 
 #Region "MBearbeitenWob_Click"
-    Private Sub MBearbeitenWob_Click(sender As Object, e As EventArgs)
+    Private Sub MBearbeitenWob_Click(sender As Object, e As EventArgs) Handles mBearbeitenWob.Click, ToolStripButton15.Click
         Dim strSlfDat As String = gOptionen.Schlüsseldatei
         Dim strMesDat As String = txtMessdatendatei.Text
         If Not File.Exists(strMesDat) Then
@@ -111,7 +106,7 @@ Partial Public Class FrmMain
     ''' The point list runs no file check and uses no key file. If the text box path does not exist,
     ''' a file dialog is shown instead, and the chosen file is not written back to the text box.
     ''' </summary>
-    Private Sub MBearbeitenPunktliste_Click(sender As Object, e As EventArgs)
+    Private Sub MBearbeitenPunktliste_Click(sender As Object, e As EventArgs) Handles mBearbeitenPunktliste.Click
         Dim strMesDat As String = ""
         If File.Exists(txtMessdatendatei.Text) Then
             strMesDat = txtMessdatendatei.Text
@@ -138,17 +133,17 @@ Partial Public Class FrmMain
 #Region "Datei anzeigen/ausgeben"
 
 #Region "MDateiDat_Click"
-    Private Sub MDateiDat_Click(sender As Object, e As EventArgs)
+    Private Sub MDateiDat_Click(sender As Object, e As EventArgs) Handles mDateiDat.Click, ToolStripButton5.Click
         DateiImEditorÖffnen(txtMessdatendatei.Text)
     End Sub
 #End Region
 #Region "MDateiLin_Click"
-    Private Sub MDateiLin_Click(sender As Object, e As EventArgs)
+    Private Sub MDateiLin_Click(sender As Object, e As EventArgs) Handles mDateiLin.Click, ToolStripButton7.Click
         DateiImEditorÖffnen(txtLinienverlaufsdatei.Text)
     End Sub
 #End Region
 #Region "MDateiErr_Click"
-    Private Sub MDateiErr_Click(sender As Object, e As EventArgs)
+    Private Sub MDateiErr_Click(sender As Object, e As EventArgs) Handles mDateiErr.Click, ToolStripButton9.Click
         ' Only the measurement file's existence is checked. The derived file is opened by name
         ' whether it was produced or not.
         If File.Exists(txtMessdatendatei.Text) Then
@@ -158,7 +153,7 @@ Partial Public Class FrmMain
     End Sub
 #End Region
 #Region "MDateiTest_Click"
-    Private Sub MDateiTest_Click(sender As Object, e As EventArgs)
+    Private Sub MDateiTest_Click(sender As Object, e As EventArgs) Handles mDateiTest.Click
         If File.Exists(txtMessdatendatei.Text) Then
             DateiImEditorÖffnen(Path.GetDirectoryName(txtMessdatendatei.Text) & "\" &
                                Path.GetFileNameWithoutExtension(txtMessdatendatei.Text) & ".tst.txt")
@@ -166,7 +161,7 @@ Partial Public Class FrmMain
     End Sub
 #End Region
 #Region "MDateiHae_Click"
-    Private Sub MDateiHae_Click(sender As Object, e As EventArgs)
+    Private Sub MDateiHae_Click(sender As Object, e As EventArgs) Handles mDateiHae.Click
         If File.Exists(txtMessdatendatei.Text) Then
             DateiImEditorÖffnen(Path.GetDirectoryName(txtMessdatendatei.Text) & "\" &
                                Path.GetFileNameWithoutExtension(txtMessdatendatei.Text) & ".hae.txt")
@@ -174,7 +169,7 @@ Partial Public Class FrmMain
     End Sub
 #End Region
 #Region "MDateiRoh_Click"
-    Private Sub MDateiRoh_Click(sender As Object, e As EventArgs)
+    Private Sub MDateiRoh_Click(sender As Object, e As EventArgs) Handles mDateiRoh.Click
         If File.Exists(txtMessdatendatei.Text) Then
             DateiImEditorÖffnen(Path.GetDirectoryName(txtMessdatendatei.Text) & "\" &
                                Path.GetFileNameWithoutExtension(txtMessdatendatei.Text) & ".roh.txt")
@@ -183,7 +178,7 @@ Partial Public Class FrmMain
     End Sub
 #End Region
 #Region "MDateiLvz_Click"
-    Private Sub MDateiLvz_Click(sender As Object, e As EventArgs)
+    Private Sub MDateiLvz_Click(sender As Object, e As EventArgs) Handles mDateiLvz.Click
         If File.Exists(txtMessdatendatei.Text) Then
             DateiImEditorÖffnen(Path.GetDirectoryName(txtMessdatendatei.Text) & "\" &
                                Path.GetFileNameWithoutExtension(txtMessdatendatei.Text) & ".lvz.txt")
@@ -192,7 +187,7 @@ Partial Public Class FrmMain
 #End Region
 
 #Region "MDateiWoc_Click"
-    Private Sub MDateiWoc_Click(sender As Object, e As EventArgs)
+    Private Sub MDateiWoc_Click(sender As Object, e As EventArgs) Handles mDateiWoc.Click
         If File.Exists(txtMessdatendatei.Text) Then
             DateiImEditorÖffnen(Path.GetDirectoryName(txtMessdatendatei.Text) & "\" &
                                Path.GetFileNameWithoutExtension(txtMessdatendatei.Text) & ".wob.txt")
@@ -201,7 +196,7 @@ Partial Public Class FrmMain
 #End Region
 
 #Region "MDateiPunktliste_Click"
-    Private Sub MDateiPunktliste_Click(sender As Object, e As EventArgs)
+    Private Sub MDateiPunktliste_Click(sender As Object, e As EventArgs) Handles mDateiPunktliste.Click
         If File.Exists(txtMessdatendatei.Text) Then
             DateiImEditorÖffnen(Path.GetDirectoryName(txtMessdatendatei.Text) & "\" &
                                Path.GetFileNameWithoutExtension(txtMessdatendatei.Text) & ".pkt.txt")
@@ -215,7 +210,7 @@ Partial Public Class FrmMain
 #Region "Extras"
 
 #Region "MExtrasOptionen_Click"
-    Private Sub MExtrasOptionen_Click(sender As Object, e As System.EventArgs)
+    Private Sub MExtrasOptionen_Click(sender As Object, e As System.EventArgs) Handles mExtrasOptionen.Click
         FrmOptionen.ShowDialog()
     End Sub
 #End Region
@@ -224,7 +219,7 @@ Partial Public Class FrmMain
 
     'Hilfe
 #Region "Hilfe"
-    Private Sub MHilfeInfo_Click(sender As Object, e As EventArgs)
+    Private Sub MHilfeInfo_Click(sender As Object, e As EventArgs) Handles mHilfeInfo.Click
         'Programminformation in MsgBox ausgeben
         MessageBox.Show("ZALVETIX" & vbCrLf & "Vorauswertung roher Nivellementdaten" & vbCrLf &
                         "Version " & Versionen.Versionsinfo & vbCrLf & vbCrLf & Chr(169) & " Musterbehörde Beispielstadt - Musteramt" _
@@ -233,16 +228,16 @@ Partial Public Class FrmMain
                         MessageBoxButtons.OK, MessageBoxIcon.Information)
     End Sub
 
-    Private Sub MHilfeAnleitung_Click(sender As Object, e As EventArgs)
+    Private Sub MHilfeAnleitung_Click(sender As Object, e As EventArgs) Handles mHilfeAnleitung.Click
         ' The manual is expected beside the program in the startup folder.
         Process.Start(Path.Combine(Application.StartupPath, "Zalvetix Anleitung.pdf"))
     End Sub
 
-    Private Sub MHilfeWebseite_Click(sender As Object, e As EventArgs)
+    Private Sub MHilfeWebseite_Click(sender As Object, e As EventArgs) Handles mHilfeWebseite.Click
         Process.Start(Versionen.Webseite)
     End Sub
 
-    Private Sub AufNeueVersionPrüfenToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub AufNeueVersionPrüfenToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles AufNeueVersionPrüfenToolStripMenuItem.Click
         Versionen.AufNeueVersionPrüfenMenu()
     End Sub
 
@@ -250,13 +245,13 @@ Partial Public Class FrmMain
 
     'Verzeichnis selection
 #Region "Verzeichnis selection"
-    Private Sub CmdBrowseVerzeichnis_Click(sender As Object, e As EventArgs)
+    Private Sub CmdBrowseVerzeichnis_Click(sender As Object, e As EventArgs) Handles cmdBrowseVerzeichnis.Click
         If diaDire.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
             txtVerzeichnis.Text = diaDire.SelectedPath
         End If
     End Sub
 
-    Private Sub TxtVerzeichnis_TextChanged(sender As Object, e As EventArgs)
+    Private Sub TxtVerzeichnis_TextChanged(sender As Object, e As EventArgs) Handles txtVerzeichnis.TextChanged
         If Directory.Exists(txtVerzeichnis.Text) Then
             txtVerzeichnis.BackColor = Color.White
         Else
@@ -266,7 +261,7 @@ Partial Public Class FrmMain
         End If
     End Sub
 
-    Private Sub CmbLand_SelectedValueChanged(sender As Object, e As EventArgs)
+    Private Sub CmbLand_SelectedValueChanged(sender As Object, e As EventArgs) Handles cmbLand.SelectedValueChanged
         'Feldnamen des im ComboBoxLand ausgewählten Landes erhalten
         'Einträge in das ComboBoxFeldname füllen
 

@@ -10,6 +10,10 @@ Partial Public Class FrmMain
     Const TRENNER09 = Chr(9) + " "
 
     'Variablen im weiteren Klassenumfang deklarieren
+    ''' <summary>
+    ''' Recent project files, kept at nine entries: index 0 maps to mVerfahren1 and index 8 to
+    ''' mVerfahren9.
+    ''' </summary>
     Dim verfahren As New List(Of String)
     Dim VerfahrenInidatei As String = ""
 

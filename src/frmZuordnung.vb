@@ -109,7 +109,7 @@ Public Class FrmZuordnung
         Dim zdatei As String = verz & "\" & arbnr & ".dat"
         Dim basis As String = Path.GetFullPath(verz & "\")
         Dim voll As String = Path.GetFullPath(zdatei)
-        If Not String.Equals(Path.GetDirectoryName(voll).TrimEnd("\"c), basis.TrimEnd("\"c),
+        If Not String.Equals(Path.GetDirectoryName(voll).TrimEnd("\"c, Path.DirectorySeparatorChar), basis.TrimEnd("\"c, Path.DirectorySeparatorChar),
                              StringComparison.OrdinalIgnoreCase) Then
             Return Nothing
         End If
