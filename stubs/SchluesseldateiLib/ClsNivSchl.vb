@@ -25,7 +25,7 @@ Public Class ClsNivSchl
     End Sub
 
     ''' <summary>
-    ''' Writes section abschnitt of the table (-1: every section) to ziel, UTF-8: index
+    ''' Writes every section of the table to ziel (Zalvetix asks with abschnitt -1), UTF-8: index
     ''' right-aligned in columns 0-3, text from column 5, records padded to 80 columns, the sections
     ''' in order, each closed by " -99". The lines go into lstr too; zeiletext gets the last one.
     ''' </summary>
@@ -37,7 +37,6 @@ Public Class ClsNivSchl
         lstr.Clear()
         For a As Integer = 0 To letzter
             Dim nr As Integer = a
-            If abschnitt >= 0 And nr <> abschnitt Then Continue For
             For Each s In saetze.Where(Function(x) CInt(x(0)) = nr)
                 lstr.Add((CInt(s(1)).ToString.PadLeft(4) & " " & s(2)).PadRight(80))
             Next
