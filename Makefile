@@ -8,9 +8,12 @@ build:
 	gcc -shared -fPIC -O2 -Wall -o stubs/NivFG/libNivFG.so stubs/NivFG/nivfg.c -lm
 	dotnet build tests/Zalvetix.Tests.vbproj
 
+# The runner is copied beside Zalvetix.exe, so that Application.StartupPath is the program's
+# folder, as when Zalvetix is started.
 test: build
-	xvfb-run -a mono $(PAKETE)/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe \
-		tests/bin/Debug/net48/Zalvetix.Tests.dll -parallel none -noshadow
+	cp $(PAKETE)/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe* tests/bin/Debug/net48/
+	cp $(PAKETE)/xunit.runner.console/2.9.3/tools/net48/xunit.runner.*.dll tests/bin/Debug/net48/
+	cd tests/bin/Debug/net48 && xvfb-run -a mono xunit.console.exe Zalvetix.Tests.dll -parallel none -noshadow
 
 run: build
 	cd src/bin/Debug/net48 && mono Zalvetix.exe

@@ -230,11 +230,11 @@ Partial Public Class FrmMain
 
     Private Sub MHilfeAnleitung_Click(sender As Object, e As EventArgs) Handles mHilfeAnleitung.Click
         ' The manual is expected beside the program in the startup folder.
-        Process.Start(Path.Combine(Application.StartupPath, "Zalvetix Anleitung.pdf"))
+        MitStandardprogrammÖffnen(Path.Combine(Application.StartupPath, "Zalvetix Anleitung.pdf"))
     End Sub
 
     Private Sub MHilfeWebseite_Click(sender As Object, e As EventArgs) Handles mHilfeWebseite.Click
-        Process.Start(Versionen.Webseite)
+        MitStandardprogrammÖffnen(Versionen.Webseite)
     End Sub
 
     Private Sub AufNeueVersionPrüfenToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles AufNeueVersionPrüfenToolStripMenuItem.Click

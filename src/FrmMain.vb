@@ -135,6 +135,8 @@ Partial Public Class FrmMain
         ' on FrmOptionen is checked.
         If FrmOptionen.ChkUpdateprüfung.Checked Then Versionen.UpdateCheck()
 
+        FrmMain_Resize(Me, EventArgs.Empty)
+
     End Sub
 
     ''' <summary>

@@ -116,4 +116,16 @@ Public Module modGlobal
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Hands a file or a web address to the desktop: on Unix through xdg-open, elsewhere through
+    ''' Process.Start.
+    ''' </summary>
+    Public Sub MitStandardprogrammÖffnen(pfad As String)
+        If Environment.OSVersion.Platform = PlatformID.Unix Then
+            Process.Start("xdg-open", """" & pfad & """")
+        Else
+            Process.Start(pfad)
+        End If
+    End Sub
+
 End Module

@@ -35,10 +35,27 @@ Public Class ExtrasTests
         Assert.Contains("Editor=/usr/bin/mousepad", File.ReadAllLines(Inidatei(ordner)))
     End Sub
 
+    ''' <summary>
+    ''' Hilfe - Anleitung hands the manual beside the program to xdg-open.
+    ''' </summary>
     <Fact>
-    Public Sub AnleitungLiegtNebenDemProgramm()
-        Dim programm = GetType(FrmMain).Assembly.Location
-        Assert.True(File.Exists(Path.Combine(Path.GetDirectoryName(programm), "Zalvetix Anleitung.pdf")))
+    Public Sub AnleitungGehtAnXdgOpen()
+        Dim ordner = NeuerOrdner()
+        Using f = Hauptfenster()
+            f.mHilfeAnleitung.PerformClick()
+        End Using
+        Dim anleitung = XdgOpenArgument(ordner)
+        Assert.Equal(Path.Combine(Path.GetDirectoryName(GetType(FrmMain).Assembly.Location), "Zalvetix Anleitung.pdf"), anleitung)
+        Assert.True(File.Exists(anleitung))
+    End Sub
+
+    <Fact>
+    Public Sub WebseiteGehtAnXdgOpen()
+        Dim ordner = NeuerOrdner()
+        Using f = Hauptfenster()
+            f.mHilfeWebseite.PerformClick()
+        End Using
+        Assert.Equal("http://127.0.0.1:1/", XdgOpenArgument(ordner))
     End Sub
 
 End Class

@@ -8,6 +8,9 @@ Public Class StartTests
             Assert.Equal({"1,ML,Musterland", "2,BS,Beispielstadt"}, f.cmbLand.Items.Cast(Of String).Select(Function(s) s.Trim))
             Assert.NotEmpty(Feld(Of List(Of TSchltab))(f, "sliste"))
             Assert.Equal("Bereit", f.sta.Items(0).Text)
+            For Each knopf In {f.cmdBrowseVerzeichnis, f.cmdBrowseMessdatendatei, f.cmdBrowseLinienverlaufsdatei}
+                Assert.True(f.ClientRectangle.Contains(knopf.Bounds), knopf.Name & " " & knopf.Bounds.ToString())
+            Next
         End Using
     End Sub
 

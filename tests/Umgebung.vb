@@ -3,7 +3,7 @@ Imports System.Reflection
 ''' <summary>
 ''' Surroundings of a test: a fresh folder with the sample data and the program's own
 ''' Zalvetix.ini in it, with the sample key file, an editor that does nothing and a web address
-''' that nothing answers.
+''' that nothing answers, and first in PATH an xdg-open that writes its argument to xdg-open.txt.
 ''' </summary>
 Module Umgebung
 
@@ -14,9 +14,25 @@ Module Umgebung
             File.Copy(datei, Path.Combine(ordner, Path.GetFileName(datei)))
         Next
         Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", ordner)
+        Dim xdgOpen As String = Path.Combine(ordner, "xdg-open")
+        File.WriteAllText(xdgOpen, "#!/bin/sh" & vbLf & "printf '%s' ""$1"" > ""$0.tmp"" && mv ""$0.tmp"" ""$0.txt""" & vbLf)
+        Process.Start("chmod", "+x """ & xdgOpen & """").WaitForExit()
+        Environment.SetEnvironmentVariable("PATH", ordner & ":" & Environment.GetEnvironmentVariable("PATH"))
         File.WriteAllLines(Inidatei(ordner), {"[Optionen]", "Schluesseldatei=" & Path.Combine(ordner, "schluessel.txt"),
                                               "Editor=/bin/true", "Webseite=http://127.0.0.1:1/"})
         Return ordner
+    End Function
+
+    ''' <summary>
+    ''' What the program handed to xdg-open, waiting up to five seconds for it.
+    ''' </summary>
+    Public Function XdgOpenArgument(ordner As String) As String
+        Dim datei As String = Path.Combine(ordner, "xdg-open.txt")
+        For i = 1 To 50
+            If File.Exists(datei) Then Exit For
+            Threading.Thread.Sleep(100)
+        Next
+        Return File.ReadAllText(datei)
     End Function
 
     Public Function Inidatei(ordner As String) As String
