@@ -11,8 +11,7 @@ build:
 # The runner is copied beside Zalvetix.exe, so that Application.StartupPath is the program's
 # folder, as when Zalvetix is started.
 test: build
-	cp $(PAKETE)/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe* tests/bin/Debug/net48/
-	cp $(PAKETE)/xunit.runner.console/2.9.3/tools/net48/xunit.runner.*.dll tests/bin/Debug/net48/
+	cp $(PAKETE)/xunit.runner.console/2.9.3/tools/net48/xunit.* tests/bin/Debug/net48/
 	cd tests/bin/Debug/net48 && xvfb-run -a mono xunit.console.exe Zalvetix.Tests.dll -parallel none -noshadow
 
 run: build
