@@ -278,8 +278,8 @@ Partial Public Class FrmMain
             ' Schltab_Kill builds the same path; both must stay identical.
             Dim db2tmp As String = Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments) & "\db2tmp.txt"
 
-            ' The extension test is case-sensitive, so ".ACCDB" is read directly as a text file.
-            If System.IO.Path.GetExtension(datei) = ".accdb" Then
+            ' The extension test ignores case, so ".ACCDB" is a database too.
+            If String.Equals(System.IO.Path.GetExtension(datei), ".accdb", StringComparison.OrdinalIgnoreCase) Then
                 Dim zeiletext As String = ""
                 Dim lstr As New List(Of String)
                 Dim CN As New SchluesseldateiLib.ClsNivSchl()

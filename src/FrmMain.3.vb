@@ -139,14 +139,13 @@ Partial Public Class FrmMain
                 text = Schltab_Latte2_Text(sliste, val1).Trim
                 ind = val1
                 sz = Schltab_Beobachter_Text(sliste, CInt(x)).Trim
-                count += 1
-                ' Setups 1 and 2 print both staffs. Setup 1 names the lower-sorting number as
+                ' Setups 1 and 2 print both staffs. Setup 1 names the lower number as
                 ' Bolzenlatte, setup 2 the higher. Setups 3 and 4 print a single staff, the lower
-                ' and the higher one respectively. Any other setup adds no line but has already
-                ' advanced count.
+                ' and the higher one respectively. Any other setup adds no line and is not counted.
+                If val2 >= 1 And val2 <= 4 Then count += 1
                 If val2 = 1 Then
-                    ' This comparison is by text, not by number, so "9" sorts after "10".
-                    If bez < text Then
+                    ' The staff numbers are compared as numbers, so 9 is lower than 10.
+                    If Val(bez) < Val(text) Then
                         If count = 1 Then
                             fliste.Add("Lattenpaar:                    " & ind.ToString("0000") & " = " & txt & ", Nr." & bez & " (Bolzenlatte) und Nr." & text & " (" & sz & ")")
                         Else
@@ -161,7 +160,7 @@ Partial Public Class FrmMain
                     End If
                 End If
                 If val2 = 2 Then
-                    If bez < text Then
+                    If Val(bez) < Val(text) Then
                         If count = 1 Then
                             fliste.Add("Lattenpaar:                    " & ind.ToString("0000") & " = " & txt & ", Nr." & text & " (Bolzenlatte) und Nr." & bez & " (" & sz & ")")
                         Else
@@ -176,7 +175,7 @@ Partial Public Class FrmMain
                     End If
                 End If
                 If val2 = 3 Then
-                    If bez < text Then
+                    If Val(bez) < Val(text) Then
                         If count = 1 Then
                             fliste.Add("Lattenpaar:                    " & ind.ToString("0000") & " = " & txt & ", Nr." & bez & " (Bolzenlatte) (" & sz & ")")
                         Else
@@ -191,7 +190,7 @@ Partial Public Class FrmMain
                     End If
                 End If
                 If val2 = 4 Then
-                    If bez < text Then
+                    If Val(bez) < Val(text) Then
                         If count = 1 Then
                             fliste.Add("Lattenpaar:                    " & ind.ToString("0000") & " = " & txt & ", Nr." & text & " (Bolzenlatte) (" & sz & ")")
                         Else

@@ -58,7 +58,8 @@ Partial Public Class FrmMain
         '------------------------------------------------------------------------------------------------------------------------
         For Each sn In sliste
             If sn.abschnitt = 20 And sn.index = index Then
-                Return sn.text.Substring(5, 1)
+                ' "-" gives -1, "+" gives 1 and anything else 0.
+                Return If(sn.text.Substring(5, 1) = "-", -1, If(sn.text.Substring(5, 1) = "+", 1, 0))
             End If
         Next
         ' Nothing in an Integer function yields 0, the same as the two temperature functions
@@ -205,11 +206,8 @@ Partial Public Class FrmMain
         Dim i As Integer = 0
 
         For i = 0 To 8
-            ' Entries whose file no longer exists are skipped, so nothing is written for that key
-            ' in this pass.
-            If IO.File.Exists(verfahren(i)) = True Then
-                Ini.Write("Recent Files", i + 1, verfahren(i), "")
-            End If
+            ' Entries whose file no longer exists are written empty, so no stale value stays.
+            Ini.Write("Recent Files", i + 1, If(IO.File.Exists(verfahren(i)), verfahren(i), ""), "")
         Next i
 
     End Sub

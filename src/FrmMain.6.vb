@@ -132,7 +132,7 @@ Partial Public Class FrmMain
                 Else
                     ttemp = e.lu_temperatur
                 End If
-                txt = txt & Space(2) & Strings.Right("        " & ttemp.ToString, 2)
+                txt = txt & Space(1) & Strings.Right("        " & ttemp.ToString, 3)
                 ' This pads with zeros to four digits and keeps only the last four. For example,
                 ' 37 becomes 0037 and 123456 becomes 3456.
                 txt = txt & Space(1) & Strings.Right("00000000" & e.beobachter.ToString, 4)

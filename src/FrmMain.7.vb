@@ -197,7 +197,7 @@ Partial Public Class FrmMain
                         ' The back run measures pkz2 to pkz1, so its sign is flipped to give the
                         ' forward height difference.
                         dhover = -rückmessung
-                        intMG1 = Min(fGrS, strecke1.genauigkeit)
+                        intMG1 = Min(fGrS, strecke2.genauigkeit)
                         intMG2 = Min(fGrS, strecke2.messart)
                         If strecke2.messart = 3 Then überschlag = True
                         suchstring = suchstring & Strings.Right(Space(99) & Format(sgef, "0"), 6)
@@ -285,15 +285,17 @@ Partial Public Class FrmMain
                     Call ZulWiderspruchDh(intland, fGrS, sgef, intMIN, intMAX, istest)
 
                     ' When no tolerance is defined (istest not 0), the point is always marked
-                    ' "Fehler Zh".
+                    ' "Fehler Zh". A point without a reference height ("" or "*") is not checked.
                     If istest = 0 Then
-                        zhund = CDbl(verlauf.hoehe) - wsmittel * 1000 + dhover
-                        If zhund < intMIN Or zhund > intMAX Then
-                            ' Padding and cutting to 110 puts the remark in a fixed column. Each
-                            ' later remark cuts off the one before, so only the last matching
-                            ' remark shows.
-                            punktstring = Strings.Left(punktstring & Space(120), 110)
-                            punktstring = punktstring & "Fehler Zh"
+                        If Not IsNothing(verlauf.hoehe) AndAlso verlauf.hoehe.Trim.Length > 0 AndAlso verlauf.hoehe.Trim <> "*" Then
+                            zhund = CDbl(verlauf.hoehe) - wsmittel * 1000 + dhover
+                            If zhund < intMIN Or zhund > intMAX Then
+                                ' Padding and cutting to 110 puts the remark in a fixed column. Each
+                                ' later remark cuts off the one before, so only the last matching
+                                ' remark shows.
+                                punktstring = Strings.Left(punktstring & Space(120), 110)
+                                punktstring = punktstring & "Fehler Zh"
+                            End If
                         End If
                     Else
                         punktstring = Strings.Left(punktstring & Space(120), 110)

@@ -141,8 +141,13 @@ Partial Public Class FrmMain
 
     lastWoche = 0
 
-    ' arliste(0) is read without a guard, so an empty data file makes it throw
-    ' ArgumentOutOfRangeException.
+    ' A data file without any Strecke ends the report here.
+    If arliste.Count = 0 Then
+      fliste.Add("Keine Strecken in der Datendatei. Abbruch.")
+      fliste.Add("========================================================================================================================")
+      SaveListe(fliste, errDatei)
+      Return -1
+    End If
     aktDatum = arliste(0).datumstr                                                                '! Tag
     aktTag = arliste(0).tag
     For i = 0 To arliste.Count - 1

@@ -260,9 +260,9 @@ Partial Public Class FrmMain
                 s = i + 1
             End If
         Next
-        ' After the loop i equals zeile.Length, so this takes the text after the last separator.
-        ' It is trimmed but its quotes are not replaced.
-        liste.Add(zeile.Substring(s, i - s).Trim)
+        ' After the loop i equals zeile.Length, so this takes the text after the last separator,
+        ' with its quotes removed like the others.
+        liste.Add(zeile.Substring(s, i - s).Trim.Replace(Chr(34), " "c).Trim)
 
         Return liste.Count
     End Function

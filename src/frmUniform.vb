@@ -396,9 +396,9 @@ Public Class FrmUniform
 
                             ' The same code at columns 32..34 as on the previous line marks a
                             ' repeated reading. Stepping back one slot makes it overwrite the
-                            ' earlier reading instead of opening a new pair. zeilecurr starts as
-                            ' 99 spaces, so the first comparison has a valid substring.
-                            If qzeile.Substring(32, 3) = zeilecurr.Substring(32, 3) Then
+                            ' earlier reading instead of opening a new pair. The previous line is
+                            ' compared only when it is long enough to hold columns 32..34.
+                            If zeilecurr.Length > 34 AndAlso qzeile.Substring(32, 3) = zeilecurr.Substring(32, 3) Then
                                 nrablesungen = nrablesungen - 1
                             End If
 
@@ -458,6 +458,8 @@ Public Class FrmUniform
         Catch ex As Exception
             fliste.Add(strecke.apkz & " - " & strecke.epkz & ex.Message & " in Zeile: " & qzeile)
             Return -1
+        Finally
+            qtr.Close()
         End Try
 
         Return 0
@@ -622,6 +624,8 @@ Public Class FrmUniform
         Catch ex As Exception
             fliste.Add(strecke.apkz & " - " & strecke.epkz & ex.Message & " in Zeile: " & qzeile)
             Return -1
+        Finally
+            qtr.Close()
         End Try
 
         Return 0
@@ -786,6 +790,8 @@ Public Class FrmUniform
         Catch ex As Exception
             fliste.Add(strecke.apkz & " - " & strecke.epkz & ex.Message & " in Zeile: " & qzeile)
             Return -1
+        Finally
+            qtr.Close()
         End Try
 
         Return 0
@@ -858,7 +864,7 @@ Public Class FrmUniform
                 If gdmFormatierung Then
 
                     ' Streckendaten zuordnen ---------------------------------------------------------------
-                    If qzeile.Substring(0, 2) = "41" Then
+                    If qzeile.Length > 1 AndAlso qzeile.Substring(0, 2) = "41" Then
 
 
                         ' Blockkennung Leica
@@ -986,6 +992,8 @@ Public Class FrmUniform
         Catch ex As Exception
             fliste.Add(strecke.apkz & " - " & strecke.epkz & ex.Message & " in Zeile: " & qzeile)
             Return -1
+        Finally
+            qtr.Close()
         End Try
 
         Return 0
@@ -1154,6 +1162,8 @@ Public Class FrmUniform
         Catch ex As Exception
             fliste.Add(strecke.apkz & " - " & strecke.epkz & ex.Message & " in Zeile: " & qzeile)
             Return -1
+        Finally
+            qtr.Close()
         End Try
 
         Return 0
@@ -1202,10 +1212,13 @@ Public Class FrmUniform
         diaDire.SelectedPath = FrmMain.txtVerzeichnis.Text.ToString
 
         If diaDire.ShowDialog() = DialogResult.OK Then
-            If txtZieldatei.Text.Substring(txtZieldatei.Text.Length - 8) <> ".tag.txt" Then
+            If Not txtZieldatei.Text.EndsWith(".tag.txt") Then
                 ' The base name without its last extension is kept: "run.dat" becomes
                 ' "run.tag.txt" in the chosen folder.
                 txtZieldatei.Text = diaDire.SelectedPath & "\" & Path.GetFileNameWithoutExtension(txtZieldatei.Text) & ".tag.txt"
+            Else
+                ' "run.tag.txt" keeps its name in the chosen folder.
+                txtZieldatei.Text = diaDire.SelectedPath & "\" & Path.GetFileName(txtZieldatei.Text)
             End If
         End If
 

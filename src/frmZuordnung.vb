@@ -78,23 +78,24 @@ Public Class FrmZuordnung
                             versioncheck = True
 
                         Case "DATUM"
-                            dateiDatum = array(k + 1)
+                            dateiDatum = array.ElementAtOrDefault(k + 1)
 
                         Case "ZEIT(B)"
-                            dateiZeit = array(k + 1)
+                            dateiZeit = array.ElementAtOrDefault(k + 1)
 
                         Case "BEOB"
-                            dateiBeob = array(k + 1)
+                            dateiBeob = array.ElementAtOrDefault(k + 1)
                     End Select
                 Next
 
-                If _datum = dateiDatum And _zeit = dateiZeit And _beob = dateiBeob Then
-                    fstring = _apkz & " - " & _epkz & ": " & "Bereits in der Zieldatei vorhanden."
-                    fliste.Add(fstring)
-                    Return True
-                End If
-
             Next
+
+            ' Letzter Block der Zieldatei
+            If _datum = dateiDatum And _zeit = dateiZeit And _beob = dateiBeob Then
+                fstring = _apkz & " - " & _epkz & ": " & "Bereits in der Zieldatei vorhanden."
+                fliste.Add(fstring)
+                Return True
+            End If
         Catch ex As Exception
             ' Datei kann nicht gelesen werden
         End Try
@@ -186,18 +187,18 @@ Public Class FrmZuordnung
                             End If
                             versioncheck = True
                         Case "P_ANF"
-                            _apkz = array(k + 1)
+                            _apkz = array.ElementAtOrDefault(k + 1)
                         Case "P_END"
-                            _epkz = array(k + 1)
+                            _epkz = array.ElementAtOrDefault(k + 1)
                         Case "ARB_NR"
-                            _arbnr = array(k + 1)
+                            _arbnr = array.ElementAtOrDefault(k + 1)
 
                         Case "DATUM"
-                            _datum = array(k + 1)
+                            _datum = array.ElementAtOrDefault(k + 1)
                         Case "ZEIT(B)"
-                            _zeit = array(k + 1)
+                            _zeit = array.ElementAtOrDefault(k + 1)
                         Case "BEOB"
-                            _beob = array(k + 1)
+                            _beob = array.ElementAtOrDefault(k + 1)
                     End Select
                 Next
 
@@ -219,6 +220,7 @@ Public Class FrmZuordnung
             End If
         Catch ex As Exception
             fliste.Add(_apkz & " - " & _epkz & ex.Message & ": " & "Fehler bei der Zuordnung.")
+            Return -1
         End Try
 
         Datei_Zuordnung = 0
@@ -258,18 +260,22 @@ Public Class FrmZuordnung
         If File.Exists(txtQuelldatei.Text) Then
             fdatei = Path.GetDirectoryName(txtQuelldatei.Text) & "\" &
                      Path.GetFileNameWithoutExtension(txtQuelldatei.Text) & ".err.txt"
-            Datei_Zuordnung(rliste, txtQuelldatei.Text, txtZielverzeichnis.Text, summe, hinzu, nicht)
+            Dim ergebnis As Integer = Datei_Zuordnung(rliste, txtQuelldatei.Text, txtZielverzeichnis.Text, summe, hinzu, nicht)
 
             If rliste.Count > 0 Then
                 ' Protokolliste schreiben
                 SaveListe(rliste, fdatei)
             End If
-            ' Quelldatei löschen
-            File.Delete(txtQuelldatei.Text)
-            MessageBox.Show("Tagesdaten erfolgreich zugeordnet." & vbLf & vbLf &
-                            "Es wurden " & CStr(summe) & " Strecken bearbeitet." & vbLf &
-                            "Es wurden " & CStr(hinzu) & " Strecken zugeordnet." & vbLf &
-                            "Es wurden " & CStr(nicht) & " Strecken nicht zugeordnet.")
+            If ergebnis = 0 Then
+                ' Quelldatei löschen
+                File.Delete(txtQuelldatei.Text)
+                MessageBox.Show("Tagesdaten erfolgreich zugeordnet." & vbLf & vbLf &
+                                "Es wurden " & CStr(summe) & " Strecken bearbeitet." & vbLf &
+                                "Es wurden " & CStr(hinzu) & " Strecken zugeordnet." & vbLf &
+                                "Es wurden " & CStr(nicht) & " Strecken nicht zugeordnet.")
+            Else
+                MessageBox.Show("Fehler bei der Zuordnung. Die Quelldatei wurde nicht gelöscht.")
+            End If
         Else
             MessageBox.Show("Quelldatei nicht gefunden.")
         End If

@@ -25,7 +25,7 @@ Module modNivFG
     Public Sub GetInfoLand(ByRef Land As Integer, <MarshalAs(UnmanagedType.VBByRefStr)> ByRef Info As String, ByRef lrtn As Integer) 'Gibt für die Landekennung Informationen über das Land zurück
     End Sub
     <DllImport("NivFG.dll", EntryPoint:="_KWSTR@12", SetLastError:=True, CharSet:=CharSet.Ansi, ExactSpelling:=True)>
-    Public Sub GetOrdnungenLand(ByRef Land As Long, <MarshalAs(UnmanagedType.VBByRefStr)> ByRef Info As String, ByRef lrtn As Integer) 'Gibt für eine Landeskennung die verfügbaren Ordnungen und Klassengrenzen zurück.
+    Public Sub GetOrdnungenLand(ByRef Land As Integer, <MarshalAs(UnmanagedType.VBByRefStr)> ByRef Info As String, ByRef lrtn As Integer) 'Gibt für eine Landeskennung die verfügbaren Ordnungen und Klassengrenzen zurück.
     End Sub
     <DllImport("NivFG.dll", EntryPoint:="_FWSTR@16", SetLastError:=True, CharSet:=CharSet.Ansi, ExactSpelling:=True)>
     Public Sub GetFormelZS(ByRef Land As Integer, ByRef Ordnung As Integer, <MarshalAs(UnmanagedType.VBByRefStr)> ByRef Info As String, ByRef lrtn As Integer)

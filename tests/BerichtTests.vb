@@ -36,6 +36,9 @@ Public Class BerichtTests
     <Fact>
     Public Sub LinienverlaufsdatentestFindetVerlaufsfehler()
         Assert.Equal(0, f.TestLIN(Datei("a.err.txt"), Datei("nivnetz_2024.lin")))
+        ' Anführungszeichen um das letzte Feld gehören nicht zum Wert.
+        File.WriteAllLines(Datei("zitat.lin"), {"3512-0-00101-0,1,101235,1998,""100"""})
+        Assert.Equal(0, f.TestLIN(Datei("c.err.txt"), Datei("zitat.lin")))
 
         Assert.Equal(-1, f.TestLIN(Datei("b.err.txt"), Datei("fehler_verlauf.lin")))
         Dim fehler = Zeilen("b.err.txt")
@@ -85,6 +88,18 @@ Public Class BerichtTests
         Assert.Contains("Grenzwertüberschreitung(en).........:       1 Streckenpaar(e) = 20,0 %", liste)
     End Sub
 
+    ''' <summary>
+    ''' A rough-check run ends at a point without a reference height.
+    ''' </summary>
+    <Fact>
+    Public Sub UeberschlagOhneBezugshoehe()
+        Dim z = File.ReadAllLines(Datei("nivnetz_2024.dat"))
+        z(5) = z(5).Replace("Art_Msg            2", "Art_Msg            3")
+        File.WriteAllLines(Datei("ueb.dat"), z)
+        Assert.Equal(0, f.Linienverzeichnis(Datei("ueb.lvz.txt"), Datei("ueb.dat"), Datei("nivnetz_2024.lin"), Datei("schluessel.txt"), 1, "ML", 2))
+        Assert.Contains(Zeilen("ueb.lvz.txt"), Function(l) l.StartsWith("3512-0-00102-0  ----") And l.Contains(" Überschlag"))
+    End Sub
+
     <Fact>
     Public Sub Wochenbericht()
         Assert.Equal(0, f.Wochenbericht(Datei("a.wob.txt"), Datei("nivnetz_2024.dat"), Datei("schluessel.txt")))
@@ -107,6 +122,9 @@ Public Class BerichtTests
         Assert.Contains("Datendatei nicht gefunden. Abbruch.", Zeilen("a.err.txt"))
         Assert.Equal(-1, f.Linienverzeichnis(Datei("b.err.txt"), Datei("nivnetz_2024.dat"), Datei("nivnetz_2024.lin"), Datei("fehlt.txt"), 1, "ML", 2))
         Assert.Contains("Schlüsseldatei nicht gefunden. Abbruch.", Zeilen("b.err.txt"))
+        File.WriteAllText(Datei("leer.dat"), "")
+        Assert.Equal(-1, f.Wochenbericht(Datei("c.wob.txt"), Datei("leer.dat"), Datei("schluessel.txt")))
+        Assert.Contains("Keine Strecken in der Datendatei. Abbruch.", Zeilen("c.wob.txt"))
     End Sub
 
     <Fact>

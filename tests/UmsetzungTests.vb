@@ -21,6 +21,8 @@ Public Class UmsetzungTests
             u.cmdStart.PerformClick()
         End Using
         Assert.False(File.Exists(Path.Combine(ordner, Path.GetFileNameWithoutExtension(rohdatei) & ".tag.err.txt")))
+        ' Die Rohdatei ist wieder frei.
+        File.Open(Path.Combine(ordner, rohdatei), FileMode.Open, FileAccess.ReadWrite, FileShare.None).Dispose()
 
         Dim fliste As New List(Of String), dliste As New List(Of TStrecke)
         Using f As New FrmMain()
@@ -65,6 +67,38 @@ Public Class UmsetzungTests
         Assert.Equal(3, fliste.Where(Function(z) z.EndsWith(": Bereits in der Zieldatei vorhanden.")).Count)
     End Sub
 
+    ''' <summary>
+    ''' A run of another observer at the same time is no duplicate, a keyword without a value does
+    ''' not stop the assignment, and a job file that cannot be written makes it fail.
+    ''' </summary>
+    <Fact>
+    Public Sub ZuordnungUnvollstaendigerStrecken()
+        Dim ordner = NeuerOrdner()
+        Dim ziel = Directory.CreateDirectory(Path.Combine(ordner, "arbeiten")).FullName
+        Dim tag = Tagesdatei(ordner)
+        Dim zeilen = File.ReadAllLines(tag)
+        Dim linien = Enumerable.Range(0, zeilen.Length).Where(Function(i) zeilen(i).StartsWith("Linie(S)")).ToArray
+        Dim fliste As New List(Of String)
+        Dim summe, hinzu, nicht As Integer
+
+        ' Strecke 2 von Beobachter 43, Strecke 3 ohne Wert nach "Beob"
+        Dim anders = zeilen.ToArray
+        anders(linien(1)) = anders(linien(1)).Replace("0042", "0043")
+        anders(linien(2)) = anders(linien(2)).Replace("0042", "")
+        File.WriteAllLines(Path.Combine(ordner, "anders.txt"), anders)
+        Assert.Equal(0, FrmZuordnung.Datei_Zuordnung(fliste, Path.Combine(ordner, "anders.txt"), ziel, summe, hinzu, nicht))
+        Assert.Equal({3, 3, 0}, {summe, hinzu, nicht})
+
+        Assert.Equal(0, FrmZuordnung.Datei_Zuordnung(fliste, tag, ziel, summe, hinzu, nicht))
+        Assert.Equal({3, 2, 1}, {summe, hinzu, nicht})
+
+        Dim gesperrt = Directory.CreateDirectory(Path.Combine(ordner, "gesperrt")).FullName
+        Directory.CreateDirectory(Path.Combine(gesperrt, "20240018.dat"))
+        fliste.Clear()
+        Assert.Equal(-1, FrmZuordnung.Datei_Zuordnung(fliste, tag, gesperrt, summe, hinzu, nicht))
+        Assert.Contains(fliste, Function(z) z.EndsWith(": Fehler bei der Zuordnung."))
+    End Sub
+
     <Fact>
     Public Sub UnbrauchbareKopfdatenWerdenGemeldet()
         Dim ordner = NeuerOrdner()
@@ -80,6 +114,18 @@ Public Class UmsetzungTests
         File.WriteAllLines(Path.Combine(ordner, "kopf13.gsi"), roh.Select(Function(z) z.Replace("42....+12", "42....+13")))
         FrmUniform.Datei_Leica_NA3000(fliste, dliste, Path.Combine(ordner, "kopf13.gsi"))
         Assert.Contains(fliste, Function(z) z.EndsWith(": Headernummer 13 ungültig. Headereingabe prüfen!"))
+    End Sub
+
+    <Fact>
+    Public Sub LeerzeileInDna03()
+        Dim ordner = NeuerOrdner()
+        Dim roh = File.ReadAllLines(Path.Combine(ordner, "dna03.gsi")).ToList
+        roh.Insert(1, "")
+        File.WriteAllLines(Path.Combine(ordner, "leer.gsi"), roh)
+        Dim fliste As New List(Of String), dliste As New List(Of String)
+        Assert.Equal(0, FrmUniform.Datei_Leica_DNA03(fliste, dliste, Path.Combine(ordner, "leer.gsi")))
+        Assert.Empty(fliste)
+        Assert.Equal(3, dliste.Where(Function(z) z.StartsWith("Version")).Count)
     End Sub
 
 End Class
