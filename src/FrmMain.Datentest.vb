@@ -1,4 +1,3 @@
-Imports SchluesseldateiLib.Schluesseldatei
 Partial Public Class FrmMain
     Inherits System.Windows.Forms.Form
 

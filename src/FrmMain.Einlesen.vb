@@ -2,7 +2,6 @@ Option Strict Off
 Option Explicit On
 
 Imports System.IO
-Imports System.Math
 Partial Public Class FrmMain
     Inherits System.Windows.Forms.Form
 
@@ -160,9 +159,9 @@ Partial Public Class FrmMain
                         dz.stand(nrs) = zs
                         Select Case dz.la_teilung
                             Case 1
-                                dz.dh += CDbl(zs.r2 / 100.0)
+                                dz.dh += zs.r2 / 100.0
                             Case 2
-                                dz.dh += CDbl(zs.r2 / 10.0)
+                                dz.dh += zs.r2 / 10.0
                             Case Else
                                 fliste.Add(dz.apkz + " - " + dz.epkz + ": Lattenteilung ungültig. Headereingabe prüfen!")
                         End Select
@@ -173,9 +172,9 @@ Partial Public Class FrmMain
                         dz.stand(nrs) = zs
                         Select Case dz.la_teilung
                             Case 1
-                                dz.dh -= CDbl(zs.v2 / 100.0)
+                                dz.dh -= zs.v2 / 100.0
                             Case 2
-                                dz.dh -= CDbl(zs.v2 / 10.0)
+                                dz.dh -= zs.v2 / 10.0
                             Case Else
                                 fliste.Add(dz.apkz + " - " + dz.epkz + ": Lattenteilung ungültig. Headereingabe prüfen!")
                         End Select
@@ -193,7 +192,6 @@ Partial Public Class FrmMain
     End Sub
     Public Sub Verlauf_Load(ByRef fliste As List(Of String), datei As String, ByRef vliste As List(Of TVerlauf))
         If System.IO.File.Exists(datei) = False Then Return
-        If System.IO.File.Exists(datei) = False Then Return
 
         Dim myencoding As System.Text.Encoding = System.Text.Encoding.GetEncoding(1252)
         Dim lines() As String = System.IO.File.ReadAllLines(datei, myencoding)
@@ -201,13 +199,12 @@ Partial Public Class FrmMain
 
         Dim sliste As New List(Of String)
 
-        Dim ce As Char() = {","c}
         Try
             For zeile = 0 To lines.Count - 1
                 ' Only empty lines are skipped; a line of blanks is kept with art " ".
                 If lines(zeile).Length = 0 Then Continue For
                 Dim z As New TVerlauf
-                Commatext(lines(zeile), New String(ce), sliste)
+                Commatext(lines(zeile), ",", sliste)
                 z.text = lines(zeile)
 
                 If lines(zeile).Substring(0, 1) = "*" Then

@@ -1,5 +1,4 @@
 Option Explicit On
-Imports SchluesseldateiLib
 
 Partial Public Class FrmMain
 
@@ -130,8 +129,8 @@ Partial Public Class FrmMain
                 If CInt(x) = d.beobachter And spliste.IndexOf(sz) < 0 Then spliste.Add(sz)
             Next
             For Each z As String In spliste
-                val1 = CInt(z.ToString.Substring(0, 4))
-                val2 = CInt(z.ToString.Substring(4, 1))
+                val1 = CInt(z.Substring(0, 4))
+                val2 = CInt(z.Substring(4, 1))
                 txt = Schltab_Latte1_Typ_Text(sliste, val1).Trim
                 bez = Schltab_Latte1_Text(sliste, val1).Trim
                 ' The second staff number comes from the same section-6 record as the first, at
@@ -238,9 +237,9 @@ Partial Public Class FrmMain
                 sz = Schltab_Beobachter_Text(sliste, CInt(x)).Trim
                 count += 1
                 If count = 1 Then
-                    fliste.Add("Vorg. Messgenauigkeit:         " & CStr(z) & " = " & text & " (" & sz & ")")
+                    fliste.Add("Vorg. Messgenauigkeit:         " & z & " = " & text & " (" & sz & ")")
                 Else
-                    fliste.Add("                               " & CStr(z) & " = " & text & " (" & sz & ")")
+                    fliste.Add("                               " & z & " = " & text & " (" & sz & ")")
                 End If
             Next
         Next

@@ -1,8 +1,5 @@
 Imports System.Math
-Imports System.Drawing
 Imports System.IO
-Imports SchluesseldateiLib.Schluesseldatei
-Imports SchluesseldateiLib
 
 Partial Public Class FrmMain
     Inherits Form
@@ -109,13 +106,13 @@ Partial Public Class FrmMain
             'Aktion auswerten
             If verlauf.art.IndexOf(":") = 0 Then Continue For
             If verlauf.art.IndexOf("#-") = 0 Then
-                fliste.Add(ChrW(12))
+                fliste.Add(vbFormFeed)
                 Continue For
             End If
             ' This test looks at text, not art. "#+" only starts a new page with column headers.
             ' Unlike "*", it keeps the current point, running height and counters.
             If verlauf.text.IndexOf("#+") = 0 Then
-                fliste.Add(ChrW(12))
+                fliste.Add(vbFormFeed)
                 fliste.Add(New String("-", 120))
                 fliste.Add("       PKZ        S   Hinmessung Rückmessung      Mittel  Mg    Ws   Min   Max      Höhe    Abw  Bezugs  HST            ")
                 fliste.Add("                 [m]      dH [m]      dH [m]      dH [m]       <--- mm/10 --->      [m]    [mm]   Jahr                  ")
@@ -130,7 +127,7 @@ Partial Public Class FrmMain
                 zähler = 0
                 pkz1 = "" : pkz2 = "" : pkz2alt = ""
                 wsmittel = 0
-                fliste.Add(ChrW(12))
+                fliste.Add(vbFormFeed)
                 fliste.Add(New String("-", 120))
                 fliste.Add("       PKZ        S   Hinmessung Rückmessung      Mittel  Mg    Ws   Min   Max      Höhe    Abw  Bezugs  HST            ")
                 fliste.Add("                 [m]      dH [m]      dH [m]      dH [m]       <--- mm/10 --->      [m]    [mm]   Jahr                  ")
@@ -241,7 +238,7 @@ Partial Public Class FrmMain
                     End If
                     ' This stores the height at pkz1 before this run is added, as "pkz;height". A
                     ' later "*" height looks the point up here.
-                    belegteliste.Add(pkz1 & New String(sep) & wsmittel)
+                    belegteliste.Add(pkz1 & ";" & wsmittel)
                     ' wsmittel is the running height in metres along the line.
                     wsmittel = wsmittel + dhover
 

@@ -37,15 +37,14 @@ Partial Public Class FrmMain
         Dim ordnungsdatei As String = Path.GetDirectoryName(strMesDat) & "\" & Path.GetFileNameWithoutExtension(strMesDat) & ".lvz.txt"
         Dim land As Integer = 0
         Dim der As String = ""
-        Dim myArray() As Char = New Char(0) {}
-        myArray(0) = CChar(",")
+        Dim trenner() As Char = {","c}
         Me.Cursor = Cursors.WaitCursor
         ' Both checks always run, because their results are added rather than joined with AndAlso,
         ' so the error file receives the findings of both. Line directories are built only when
         ' the sum is zero.
         If TestDAT(strErrDat, strMesDat, strSlfDat) + TestLIN(strErrDat, strLinDat) = 0 Then
             'Einstellungen für die Fehlergrenzen laden
-            Dim eingabe() As String = cmbLand.Text.Split(myArray, StringSplitOptions.RemoveEmptyEntries)
+            Dim eingabe() As String = cmbLand.Text.Split(trenner, StringSplitOptions.RemoveEmptyEntries)
             If eingabe.Count > 1 Then
                 land = CInt(eingabe(0))
                 der = eingabe(1)

@@ -1,6 +1,5 @@
 Option Explicit On
 
-Imports System.Runtime.InteropServices
 Imports System.IO
 Partial Public Class FrmMain
     Inherits Form

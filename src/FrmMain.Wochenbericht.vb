@@ -1,5 +1,3 @@
-Imports Zalvetix.modGlobal
-
 Partial Public Class FrmMain
   Inherits System.Windows.Forms.Form
 

@@ -1,5 +1,4 @@
 Imports System.IO
-Imports System.Collections.Generic
 
 Public Class FrmUniform
 
@@ -9,10 +8,10 @@ Public Class FrmUniform
     Structure TStand
         Public nr As Integer            'Standpunktnummer über alle Loops dieser Strecke fortlaufend
         Public zielweite As Integer     'mittlere Zielweite
-        Public r1 As long               'Lattenablesung
-        Public v1 As long               'Visurablesung
-        Public r2 As long
-        Public v2 As long
+        Public r1 As Long               'Lattenablesung
+        Public v1 As Long               'Visurablesung
+        Public r2 As Long
+        Public v2 As Long
     End Structure
 
     ''' <summary>
@@ -77,7 +76,7 @@ Public Class FrmUniform
 
         dliste.Add("Version           " & strecke.version)
         ' "0000" pads but never truncates: 7 becomes "0007", and 12345 stays "12345".
-        dliste.Add("Strecke         " & strecke.strecke.ToString("0000") & "   Anz_Aufst       " & strecke.staende.ToString("0000") & "   Umsetzung        " & Versionen.Versionsnummer$)
+        dliste.Add("Strecke         " & strecke.strecke.ToString("0000") & "   Anz_Aufst       " & strecke.staende.ToString("0000") & "   Umsetzung        " & Versionen.Versionsnummer)
         dliste.Add("Arb_Nr      " & strecke.arbeit & "   Datum       " & strecke.datum & "   Zeit(B)         " & strecke.zeit)
         dliste.Add("Linie(S)      " & strecke.linie & "   Instr           " & strecke.instrument.ToString("0000") & "   Beob            " & strecke.beobachter.ToString("0000"))
         dliste.Add("H/R/Abbr           " & strecke.richtung & "   AblFolge           " & strecke.ablesefolge & "   Genau              " & strecke.genauigkeit)
@@ -180,7 +179,7 @@ Public Class FrmUniform
     ''' strecke because the list is cleared for each strecke. While ablesefolge is still 0, before
     ''' header 6 has set it, every stand is rejected with a log entry.
     ''' </summary>
-    Public Shared Sub Standzuordnung(ByRef fliste As List(Of String), ByRef strecke As TStrecke, ByVal iStd As Integer, ByVal iAbl As Integer, ByVal zw() As Double, ByVal abl() As long)
+    Public Shared Sub Standzuordnung(ByRef fliste As List(Of String), ByRef strecke As TStrecke, ByVal iStd As Integer, ByVal iAbl As Integer, ByVal zw() As Double, ByVal abl() As Long)
         ' --------------------------------------------------------------------------------
         ' anlegen eines Standes in der Standliste der Strecke
         Dim stand As New TStand
@@ -192,8 +191,8 @@ Public Class FrmUniform
                 ' CInt rounds halves to even: 25.3 and 24.8 give 25.05, which becomes 25; 24 and
                 ' 25 give 24.5, which becomes 24.
                 stand.zielweite = CInt((zw(0) + zw(1)) / 2)
-                stand.r1 = CLng(abl(0))
-                stand.v1 = CLng(abl(1))
+                stand.r1 = abl(0)
+                stand.v1 = abl(1)
                 strecke.stand.Add(stand)
 
             Case 2, 9
@@ -202,14 +201,14 @@ Public Class FrmUniform
                     Case 0
                         stand.nr = strecke.stand.Count + 1
                         stand.zielweite = CInt((zw(0) + zw(1)) / 2)
-                        stand.r1 = CLng(abl(0))
-                        stand.v1 = CLng(abl(1))
+                        stand.r1 = abl(0)
+                        stand.v1 = abl(1)
                         strecke.stand.Add(stand)
                     Case 1
                         stand.nr = strecke.stand.Count + 1
                         stand.zielweite = CInt((zw(0) + zw(1)) / 2)
-                        stand.r1 = CLng(abl(1))
-                        stand.v1 = CLng(abl(0))
+                        stand.r1 = abl(1)
+                        stand.v1 = abl(0)
                         strecke.stand.Add(stand)
                 End Select
 
@@ -245,7 +244,7 @@ Public Class FrmUniform
 
         ' Pending readings of the current pair live in slots 0 and 1.
         Dim zw(3) As Double
-        Dim abl(3) As long
+        Dim abl(3) As Long
 
         strecke.stand = New List(Of TStand)
         strecke.version = 11
@@ -483,7 +482,7 @@ Public Class FrmUniform
         Dim headerTxt As String
 
         Dim zw(3) As Double
-        Dim abl(3) As long
+        Dim abl(3) As Long
 
         strecke.stand = New List(Of TStand)
         strecke.version = 11
@@ -648,7 +647,7 @@ Public Class FrmUniform
         Dim headerTxt As String
 
         Dim zw(3) As Double
-        Dim abl(3) As long
+        Dim abl(3) As Long
 
         strecke.stand = New List(Of TStand)
         strecke.version = 11
@@ -813,7 +812,7 @@ Public Class FrmUniform
         Dim headerTxt As String
 
         Dim zw(3) As Double
-        Dim abl(3) As long
+        Dim abl(3) As Long
         Dim gdmFormatierung As Boolean = False
 
         strecke.stand = New List(Of TStand)
@@ -1029,7 +1028,7 @@ Public Class FrmUniform
         Dim headerTxt As String
 
         Dim zw(3) As Double
-        Dim abl(3) As long
+        Dim abl(3) As Long
 
         strecke.stand = New List(Of TStand)
         strecke.version = 11
@@ -1209,7 +1208,7 @@ Public Class FrmUniform
 
     Private Sub CmdBrowseZieldatei_Click(sender As Object, e As EventArgs) Handles cmdBrowseZieldatei.Click
         diaDire.RootFolder = Environment.SpecialFolder.Desktop
-        diaDire.SelectedPath = FrmMain.txtVerzeichnis.Text.ToString
+        diaDire.SelectedPath = FrmMain.txtVerzeichnis.Text
 
         If diaDire.ShowDialog() = DialogResult.OK Then
             If Not txtZieldatei.Text.EndsWith(".tag.txt") Then

@@ -140,7 +140,6 @@ Public Class FrmZuordnung
         If Not File.Exists(qdatei) Then Return -1
 
         Dim separators As Char() = {" "c, ","c}
-        Dim zdata As String
         Dim array As String()
         Dim k As Integer
         Dim versioncheck As Boolean = False
@@ -153,11 +152,10 @@ Public Class FrmZuordnung
             For Each ZEILE As String In File.ReadAllLines(qdatei)
 
                 ' zeile merken
-                zdata = ZEILE
-                zliste.Add(zdata)
+                zliste.Add(ZEILE)
 
                 ' zeile in array zerlegen
-                array = zdata.Split(separators, StringSplitOptions.RemoveEmptyEntries)
+                array = ZEILE.Split(separators, StringSplitOptions.RemoveEmptyEntries)
                 For k = 0 To array.Length - 1
 
                     ' zeile scannen
@@ -183,7 +181,7 @@ Public Class FrmZuordnung
                                 End If
                                 ' alle Zeilen ohne Version entfernen
                                 zliste.Clear()           ' alle sind weg
-                                zliste.Add(zdata)        ' 1. Zeile setzen
+                                zliste.Add(ZEILE)        ' 1. Zeile setzen
                             End If
                             versioncheck = True
                         Case "P_ANF"
@@ -232,8 +230,7 @@ Public Class FrmZuordnung
     End Sub
 
     Private Sub FrmZuordnung_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
-        ' ESC
-        If e.KeyValue = 27 Then Me.Close()
+        If e.KeyValue = Keys.Escape Then Me.Close()
     End Sub
 
     Private Sub CmdStart_Click(sender As Object, e As EventArgs) Handles cmdStart.Click
@@ -270,9 +267,9 @@ Public Class FrmZuordnung
                 ' Quelldatei löschen
                 File.Delete(txtQuelldatei.Text)
                 MessageBox.Show("Tagesdaten erfolgreich zugeordnet." & vbLf & vbLf &
-                                "Es wurden " & CStr(summe) & " Strecken bearbeitet." & vbLf &
-                                "Es wurden " & CStr(hinzu) & " Strecken zugeordnet." & vbLf &
-                                "Es wurden " & CStr(nicht) & " Strecken nicht zugeordnet.")
+                                "Es wurden " & summe & " Strecken bearbeitet." & vbLf &
+                                "Es wurden " & hinzu & " Strecken zugeordnet." & vbLf &
+                                "Es wurden " & nicht & " Strecken nicht zugeordnet.")
             Else
                 MessageBox.Show("Fehler bei der Zuordnung. Die Quelldatei wurde nicht gelöscht.")
             End If
