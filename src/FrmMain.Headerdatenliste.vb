@@ -18,12 +18,12 @@ Partial Public Class FrmMain
         Dim sz As String = ""
         Dim txt, text, bez As String
         Dim ind As Integer
-        Dim dz As Date
-        Dim lrd As Date
+        Dim erstesDatum As Date
+        Dim letztesDatum As Date
         ' The starting minimum and maximum are deliberately inverted so the first section replaces
         ' both. With an empty dliste the line reads "50 bis -50".
-        Dim minus_temp_max As Integer = 50
-        Dim plus_temp_max As Integer = -50
+        Dim tempMin As Integer = 50
+        Dim tempMax As Integer = -50
         Dim temp As Integer
 
         ebezliste.Clear()
@@ -59,10 +59,10 @@ Partial Public Class FrmMain
             ' Stored temperatures above 50 encode negative values: 95 becomes -5 and 51 becomes
             ' -49, while 50 stays 50. The usable range is therefore -49 to 50.
             If temp > 50 Then temp = temp - 100
-            If temp < minus_temp_max Then minus_temp_max = temp
-            If temp > plus_temp_max Then plus_temp_max = temp
+            If temp < tempMin Then tempMin = temp
+            If temp > tempMax Then tempMax = temp
         Next
-        fliste.Add("Temperatur (Invarband):        " & minus_temp_max & " bis " & plus_temp_max & " Grad Celsius")
+        fliste.Add("Temperatur (Invarband):        " & tempMin & " bis " & tempMax & " Grad Celsius")
 
         ebezliste.Clear()
         For Each d In dliste
@@ -248,20 +248,20 @@ Partial Public Class FrmMain
         For Each x As String In ebezliste
             ' These are sentinel bounds parsed through the current culture. Every observer in
             ' ebezliste has at least one section, so both are replaced by real dates.
-            dz = CDate("01.01.9999")
-            lrd = CDate("01.01.0001")
+            erstesDatum = CDate("01.01.9999")
+            letztesDatum = CDate("01.01.0001")
             For Each d In dliste
-                If CInt(x) = d.beobachter And d.datum < dz Then dz = d.datum
-                If CInt(x) = d.beobachter And d.datum > lrd Then lrd = d.datum
+                If CInt(x) = d.beobachter And d.datum < erstesDatum Then erstesDatum = d.datum
+                If CInt(x) = d.beobachter And d.datum > letztesDatum Then letztesDatum = d.datum
             Next
             sz = Schltab_Beobachter_Text(sliste, CInt(x)).Trim
             count += 1
             If count = 1 Then
                 ' The dates are concatenated with the current culture's default date format,
                 ' including any time part.
-                fliste.Add("Messzeitraum:                  " & sz & " = " & dz & " bis " & lrd)
+                fliste.Add("Messzeitraum:                  " & sz & " = " & erstesDatum & " bis " & letztesDatum)
             Else
-                fliste.Add("                               " & sz & " = " & dz & " bis " & lrd)
+                fliste.Add("                               " & sz & " = " & erstesDatum & " bis " & letztesDatum)
             End If
         Next
     End Sub

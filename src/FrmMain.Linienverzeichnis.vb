@@ -15,7 +15,7 @@ Partial Public Class FrmMain
 
         Dim streckenliste As New List(Of TStrecke), verlaufliste As New List(Of TVerlauf)
         Dim nichtbenutzt As New List(Of String), belegteliste As New List(Of String)
-        Dim istknotenliste As New List(Of Integer), knotenliste As New List(Of String)
+        Dim kliste As New List(Of Integer), knotenliste As New List(Of String)
         Dim gelieferteDatei As String = linDatei & ".g.txt"
         Dim verlauf As TVerlauf
         Dim strecke As TStrecke, strecke1 As TStrecke, strecke2 As TStrecke
@@ -23,31 +23,31 @@ Partial Public Class FrmMain
         Dim teile() As String
         Dim pkz1 As String = "", pkz2 As String = "", pkz2alt As String = ""
         Dim zähler As Integer = 0, hzähler As Integer = 0
-        Dim wsmittel As Double = 0, hoehe2alt As Double = 0
+        Dim hoehe As Double = 0, hoehe2alt As Double = 0
         Dim hvzähler As Integer = 0
         Dim sshoehe As Double = 0, slinie1 As Double = 0, sgef As Double = 0
-        Dim hinmessung As Double = 0, rückmessung As Double = 0, sworth As Double = 0, dhover As Double = 0, zhund As Double = 0
-        Dim intMG1 As Integer = 9, intMG2 As Integer = 9, istest As Integer = 0
-        Dim intMIN As Double = 0, intMAX As Double = 0
+        Dim hinmessung As Double = 0, rückmessung As Double = 0, diff As Double = 0, dhMittel As Double = 0, widerspruch As Double = 0
+        Dim intMG1 As Integer = 9, intMG2 As Integer = 9, ergebnis As Integer = 0
+        Dim grenzeMin As Double = 0, grenzeMax As Double = 0
         Dim überschlag As Boolean = False
-        Dim alleartgrenzt As Integer = 0, halbgrenzt1 As Integer = 0, halbgrenzt2 As Integer = 0 'Fehlerhälften
-        Dim dritteltdengrenzt1 As Integer = 0, dritteltdengrenzt2 As Integer = 0, dritteltdengrenzt3 As Integer = 0 'Fehlerdrittel
-        Dim diegrenzt As Integer = 0 'Grenzüberschreitungen
-        Dim gelesen As Boolean = False
+        Dim summePaare As Integer = 0, summeHaelfte1 As Integer = 0, summeHaelfte2 As Integer = 0 'Fehlerhälften
+        Dim summeDrittel1 As Integer = 0, summeDrittel2 As Integer = 0, summeDrittel3 As Integer = 0 'Fehlerdrittel
+        Dim summeFehler As Integer = 0 'Grenzüberschreitungen
+        Dim ok As Boolean = False
         Dim hinstreckenanzahl As Integer = 0, rueckstreckenanzahl As Integer = 0
         Dim suchstring As String = "", punktstring As String = ""
         Dim alleart As Integer, alleartliste As Double
-        Dim hinzähler As Integer, hsummeslinie As Double
-        Dim rückzähler As Integer, rsummeslinie As Double
-        Dim rhst As Integer, rhsummeslinie As Double
-        Dim knotenzähler As Integer, knotensummeslinie As Double
-        Dim schleifenzähler As Integer, schleifensummeslinie As Double
+        Dim wiederholungszähler As Integer, wiederholungssummeslinie As Double
+        Dim neumessungszähler As Integer, neumessungssummeslinie As Double
+        Dim überschlagzähler As Integer, überschlagsummeslinie As Double
+        Dim kontrollzähler As Integer, kontrollsummeslinie As Double
+        Dim sonstigezähler As Integer, sonstigesummeslinie As Double
         Dim nichtzähler As Integer, nichtsummeslinie As Double
         Dim summezähler As Integer, summeslinie As Double
-        Dim zeit() As Integer
+        Dim streckenJeOrdnung() As Integer
         Dim kmfehler As Double, kmpaare As Integer
-        Dim iart1 As Integer
-        Dim shund As Double
+        Dim i As Integer
+        Dim schleifenwiderspruch As Double
 
         ' The header goes in before the existence checks, so an aborted report still names every
         ' input file.
@@ -126,7 +126,7 @@ Partial Public Class FrmMain
                 knotenliste.Add("*")
                 zähler = 0
                 pkz1 = "" : pkz2 = "" : pkz2alt = ""
-                wsmittel = 0
+                hoehe = 0
                 fliste.Add(vbFormFeed)
                 fliste.Add(New String("-", 120))
                 fliste.Add("       PKZ        S   Hinmessung Rückmessung      Mittel  Mg    Ws   Min   Max      Höhe    Abw  Bezugs  HST            ")
@@ -149,7 +149,7 @@ Partial Public Class FrmMain
 
                 'Streckenpaarsuche
                 punktstring = verlauf.pkz & "  --------------------------------------------------------------"
-                Call StreckenPaarSuche(streckenliste, pkz1, pkz2, istknotenliste, hinstreckenanzahl, rueckstreckenanzahl)
+                Call StreckenPaarSuche(streckenliste, pkz1, pkz2, kliste, hinstreckenanzahl, rueckstreckenanzahl)
                 ' And binds tighter than Or, so only the counts (1,1), (1,0) and (0,1) are
                 ' evaluated. Any other combination goes to the Else branch.
                 If hinstreckenanzahl = 1 And rueckstreckenanzahl = 1 Or hinstreckenanzahl = 1 And rueckstreckenanzahl = 0 Or hinstreckenanzahl = 0 And rueckstreckenanzahl = 1 Then
@@ -157,8 +157,8 @@ Partial Public Class FrmMain
 
                     strecke1 = Nothing : strecke2 = Nothing
                     ' Marking benutzt removes the run from the unused list in the statistics.
-                    If istknotenliste.Count > 0 Then strecke1 = streckenliste.Item(istknotenliste(0)) : strecke1.benutzt = True : streckenliste.Item(istknotenliste(0)) = strecke1   'Hinstrecke
-                    If istknotenliste.Count > 1 Then strecke2 = streckenliste.Item(istknotenliste(1)) : strecke2.benutzt = True : streckenliste.Item(istknotenliste(1)) = strecke2  'Rückstrecke
+                    If kliste.Count > 0 Then strecke1 = streckenliste.Item(kliste(0)) : strecke1.benutzt = True : streckenliste.Item(kliste(0)) = strecke1   'Hinstrecke
+                    If kliste.Count > 1 Then strecke2 = streckenliste.Item(kliste(1)) : strecke2.benutzt = True : streckenliste.Item(kliste(1)) = strecke2  'Rückstrecke
                     intMG1 = 9 : intMG2 = 9
 
                     ' A first run that starts at pkz2 is the back run, so the two are swapped to
@@ -176,14 +176,14 @@ Partial Public Class FrmMain
                         sgef = strecke1.weg
                         slinie1 = slinie1 + sgef
                         hinmessung = strecke1.dh / 1000
-                        dhover = hinmessung
+                        dhMittel = hinmessung
                         intMG1 = Min(fGrS, strecke1.genauigkeit)
                         intMG2 = Min(fGrS, strecke1.messart)
                         If strecke1.messart = 3 Then überschlag = True
                         suchstring = suchstring & Strings.Right(Space(99) & Format(sgef, "0"), 6)
                         suchstring = suchstring & Strings.Right(Space(99) & Format(hinmessung, "0.00000"), 12)
                         suchstring = suchstring & Space(12)
-                        suchstring = suchstring & Strings.Right(Space(99) & Format(dhover, "0.00000"), 12)
+                        suchstring = suchstring & Strings.Right(Space(99) & Format(dhMittel, "0.00000"), 12)
                         suchstring = suchstring & Strings.Right(Space(99) & Format(intMG2, "0"), 4)
                     End If
 
@@ -193,68 +193,68 @@ Partial Public Class FrmMain
                         rückmessung = strecke2.dh / 1000
                         ' The back run measures pkz2 to pkz1, so its sign is flipped to give the
                         ' forward height difference.
-                        dhover = -rückmessung
+                        dhMittel = -rückmessung
                         intMG1 = Min(fGrS, strecke2.genauigkeit)
                         intMG2 = Min(fGrS, strecke2.messart)
                         If strecke2.messart = 3 Then überschlag = True
                         suchstring = suchstring & Strings.Right(Space(99) & Format(sgef, "0"), 6)
                         suchstring = suchstring & Space(12)
                         suchstring = suchstring & Strings.Right(Space(99) & Format(rückmessung, "0.00000"), 12)
-                        suchstring = suchstring & Strings.Right(Space(99) & Format(dhover, "0.00000"), 12)
+                        suchstring = suchstring & Strings.Right(Space(99) & Format(dhMittel, "0.00000"), 12)
                         suchstring = suchstring & Strings.Right(Space(99) & Format(intMG2, "0"), 4)
                     End If
 
                     If hinstreckenanzahl = 1 And rueckstreckenanzahl = 1 Then
-                        istest = StreckenVergleich(strecke1, strecke2, sworth, sgef, intland, intMG1, zhund, intMIN, intMAX, gelesen, alleartgrenzt, halbgrenzt1, halbgrenzt2, dritteltdengrenzt1, dritteltdengrenzt2, dritteltdengrenzt3, diegrenzt)
+                        ergebnis = StreckenVergleich(strecke1, strecke2, diff, sgef, intland, intMG1, widerspruch, grenzeMin, grenzeMax, ok, summePaare, summeHaelfte1, summeHaelfte2, summeDrittel1, summeDrittel2, summeDrittel3, summeFehler)
                         sgef = (strecke1.weg + strecke2.weg) / 2.0
                         slinie1 = slinie1 + sgef
                         hinmessung = strecke1.dh / 1000
                         rückmessung = strecke2.dh / 1000
                         ' Mean of forward and back. Forward 1.23456 m and back -1.23440 m give
                         ' 1.23448 m.
-                        dhover = (hinmessung - rückmessung) / 2.0
+                        dhMittel = (hinmessung - rückmessung) / 2.0
                         If strecke1.messart = 3 Then überschlag = True
                         If strecke2.messart = 3 Then überschlag = True
                         ' The misclosure in mm/10 is metres times 10000. With the numbers above,
                         ' 0.00016 m gives 1.6. Values of 1000 or more, which is 100 mm and up, do
                         ' not fit the 6-wide column and print as ***.
-                        zhund = (hinmessung + rückmessung) * 10000.0
+                        widerspruch = (hinmessung + rückmessung) * 10000.0
                         suchstring = suchstring & Strings.Right(Space(99) & Format(sgef, "0"), 6)
                         suchstring = suchstring & Strings.Right(Space(99) & Format(hinmessung, "0.00000"), 12)
                         suchstring = suchstring & Strings.Right(Space(99) & Format(rückmessung, "0.00000"), 12)
-                        suchstring = suchstring & Strings.Right(Space(99) & Format(dhover, "0.00000"), 12)
+                        suchstring = suchstring & Strings.Right(Space(99) & Format(dhMittel, "0.00000"), 12)
                         suchstring = suchstring & Strings.Right(Space(99) & Format(intMG1, "0"), 4)
-                        If Abs(zhund) < 1000 Then
-                            suchstring = suchstring & Strings.Right(Space(99) & Format(zhund, "0"), 6)
+                        If Abs(widerspruch) < 1000 Then
+                            suchstring = suchstring & Strings.Right(Space(99) & Format(widerspruch, "0"), 6)
                         Else
                             suchstring = suchstring & "   ***"
                         End If
-                        ' Min, Max and the Ws check are printed only when istest is 0.
-                        If istest = 0 Then
-                            suchstring = suchstring & Strings.Right(Space(99) & Format(intMIN, "0"), 6)
-                            suchstring = suchstring & Strings.Right(Space(99) & Format(intMAX, "0"), 6)
-                            If zhund < intMIN Or zhund > intMAX Then suchstring = suchstring & Space(32) & "Fehler Ws"
+                        ' Min, Max and the Ws check are printed only when ergebnis is 0.
+                        If ergebnis = 0 Then
+                            suchstring = suchstring & Strings.Right(Space(99) & Format(grenzeMin, "0"), 6)
+                            suchstring = suchstring & Strings.Right(Space(99) & Format(grenzeMax, "0"), 6)
+                            If widerspruch < grenzeMin Or widerspruch > grenzeMax Then suchstring = suchstring & Space(32) & "Fehler Ws"
                         End If
                     End If
                     ' This stores the height at pkz1 before this run is added, as "pkz;height". A
                     ' later "*" height looks the point up here.
-                    belegteliste.Add(pkz1 & ";" & wsmittel)
-                    ' wsmittel is the running height in metres along the line.
-                    wsmittel = wsmittel + dhover
+                    belegteliste.Add(pkz1 & ";" & hoehe)
+                    ' hoehe is the running height in metres along the line.
+                    hoehe = hoehe + dhMittel
 
                     ' hzähler is 1 only after a connection point. Any run that is not a valid pair
                     ' clears it, and the running height is then no longer printed.
                     If hzähler = 1 Then
-                        punktstring = punktstring & Strings.Right(Space(99) & Format(wsmittel, "0.000"), 11)  'Mittel2
+                        punktstring = punktstring & Strings.Right(Space(99) & Format(hoehe, "0.000"), 11)  'Mittel2
                         If Not IsNothing(verlauf.hoehe) AndAlso verlauf.hoehe.Trim.Length > 0 AndAlso verlauf.hoehe.Trim <> "*" Then
                             ' Deviation from the reference height in mm, where verlauf.hoehe is in
                             ' mm. A running height of 101.2345 m against "101230" gives 4.5.
-                            Dim dhoverhoehe As Double = (wsmittel - CDbl(verlauf.hoehe) / 1000) * 1000
-                            If Abs(dhoverhoehe) > 9999 Then
+                            Dim abweichung As Double = (hoehe - CDbl(verlauf.hoehe) / 1000) * 1000
+                            If Abs(abweichung) > 9999 Then
                                 'Der fehler ist zu groß -> 'degressives Nivellement"
                                 punktstring = punktstring & "   ***"
                             Else
-                                punktstring = punktstring & Strings.Right(Space(99) & Format(dhoverhoehe, "0"), 6)
+                                punktstring = punktstring & Strings.Right(Space(99) & Format(abweichung, "0"), 6)
                             End If
                             ' The year is left-padded to four digits, so "95" prints as "0095".
                             punktstring = punktstring & "  (" & Strings.Right("0000" & verlauf.jahr, 4) & ")  " & verlauf.hst
@@ -279,14 +279,14 @@ Partial Public Class FrmMain
                     punktstring = punktstring.Substring(0, 67) & " Überschlag" & punktstring.Substring(78, punktstring.Length - 78)
 
                     'Schlecht - falsch, da in der FehlerGrenzen-Unit nicht alle Fehlerordnungen aufgelistet sind!!!
-                    Call ZulWiderspruchDh(intland, fGrS, sgef, intMIN, intMAX, istest)
+                    Call ZulWiderspruchDh(intland, fGrS, sgef, grenzeMin, grenzeMax, ergebnis)
 
-                    ' When no tolerance is defined (istest not 0), the point is always marked
+                    ' When no tolerance is defined (ergebnis not 0), the point is always marked
                     ' "Fehler Zh". A point without a reference height ("" or "*") is not checked.
-                    If istest = 0 Then
+                    If ergebnis = 0 Then
                         If Not IsNothing(verlauf.hoehe) AndAlso verlauf.hoehe.Trim.Length > 0 AndAlso verlauf.hoehe.Trim <> "*" Then
-                            zhund = CDbl(verlauf.hoehe) - wsmittel * 1000 + dhover
-                            If zhund < intMIN Or zhund > intMAX Then
+                            widerspruch = CDbl(verlauf.hoehe) - hoehe * 1000 + dhMittel
+                            If widerspruch < grenzeMin Or widerspruch > grenzeMax Then
                                 ' Padding and cutting to 110 puts the remark in a fixed column. Each
                                 ' later remark cuts off the one before, so only the last matching
                                 ' remark shows.
@@ -306,11 +306,11 @@ Partial Public Class FrmMain
                 End If
 
                 'Kontrollstreckensuche
-                Call KontrollstreckenSuche(streckenliste, pkz1, pkz2, istknotenliste)
-                If istknotenliste.Count > 0 Then
-                    For iart1 = 0 To istknotenliste.Count - 1
-                        strecke = streckenliste.Item(istknotenliste(iart1))
-                        strecke.benutzt = True : streckenliste.Item(istknotenliste(iart1)) = strecke
+                Call KontrollstreckenSuche(streckenliste, pkz1, pkz2, kliste)
+                If kliste.Count > 0 Then
+                    For i = 0 To kliste.Count - 1
+                        strecke = streckenliste.Item(kliste(i))
+                        strecke.benutzt = True : streckenliste.Item(kliste(i)) = strecke
                         If strecke.apkz = pkz1 And strecke.epkz = pkz2 Then
                             suchstring = Space(14)
                             suchstring = suchstring & Strings.Right(Space(99) & Format(strecke.weg, "0"), 6)
@@ -373,7 +373,7 @@ Partial Public Class FrmMain
                 If verlauf.kennung.IndexOf("1") >= 0 Then
                     zähler = 1
                     hzähler = 1 'Mittel2
-                    wsmittel = 0 'Mittel2
+                    hoehe = 0 'Mittel2
                     ' "*" takes the height already carried to this point from belegteliste. Every
                     ' matching entry is read, so the last one wins.
                     If verlauf.hoehe.Trim.Length > 0 Then
@@ -382,20 +382,20 @@ Partial Public Class FrmMain
                             For Each bel As String In belegteliste
                                 teile = bel.Split(sep, StringSplitOptions.RemoveEmptyEntries)
                                 If teile(0) = verlauf.pkz Then
-                                    wsmittel = CDbl(teile(1))
-                                    verlauf.hoehe = (wsmittel / 1000).ToString
+                                    hoehe = CDbl(teile(1))
+                                    verlauf.hoehe = (hoehe / 1000).ToString
                                 End If
                             Next
                         Else
                             ' verlauf.hoehe is in mm here, so it is divided by 1000 to get metres.
-                            wsmittel = CDbl(verlauf.hoehe) / 1000
+                            hoehe = CDbl(verlauf.hoehe) / 1000
                         End If
                     Else
-                        wsmittel = 0
+                        hoehe = 0
                     End If
                     suchstring = verlauf.pkz
                     suchstring = suchstring & "  ------------------------------------------------- Anschlußhöhe"
-                    suchstring = suchstring & Strings.Right(Space(99) & Format(wsmittel, "0.000"), 11)
+                    suchstring = suchstring & Strings.Right(Space(99) & Format(hoehe, "0.000"), 11)
                     suchstring = suchstring & "        (" & Strings.Right("0000" & verlauf.jahr, 4)
                     suchstring = suchstring & ")  " & verlauf.hst
                     fliste.Add(suchstring)
@@ -406,29 +406,29 @@ Partial Public Class FrmMain
                     zähler = 1
                     hzähler = 1 'Mittel2
                     If hvzähler = 0 Then
-                        wsmittel = 0 'Mittel2
+                        hoehe = 0 'Mittel2
                         If verlauf.hoehe.Trim.Length > 0 Then
                             If verlauf.hoehe.Trim = "*" Then
                                 'Schlecht - Höhe aus dem bestimmt worden Fichpunkt verwendet
                                 For Each bel As String In belegteliste
                                     teile = bel.Split(sep, StringSplitOptions.RemoveEmptyEntries)
                                     If teile(0) = verlauf.pkz Then
-                                        wsmittel = CDbl(teile(1))
-                                        verlauf.hoehe = (wsmittel / 1000).ToString
+                                        hoehe = CDbl(teile(1))
+                                        verlauf.hoehe = (hoehe / 1000).ToString
                                     End If
                                 Next
                             Else
-                                wsmittel = CDbl(verlauf.hoehe) / 1000
+                                hoehe = CDbl(verlauf.hoehe) / 1000
                             End If
                         Else
-                            wsmittel = 0
+                            hoehe = 0
                         End If
                         hvzähler = 1
                         slinie1 = 0
-                        sshoehe = wsmittel
+                        sshoehe = hoehe
                         suchstring = verlauf.pkz
                         suchstring = suchstring & "  --------------------------------- Schleifenbeginn Anschlußhöhe"
-                        suchstring = suchstring & Strings.Right(Space(99) & Format(wsmittel, "0.000"), 11)
+                        suchstring = suchstring & Strings.Right(Space(99) & Format(hoehe, "0.000"), 11)
                         suchstring = suchstring & "        (" & Strings.Right("0000" & verlauf.jahr, 4)
                         suchstring = suchstring & ")  " & verlauf.hst
                         fliste.Add(suchstring)
@@ -438,18 +438,19 @@ Partial Public Class FrmMain
                         suchstring = suchstring & "  ----------------------------------- Schleifenende Abschlußhöhe"
                         suchstring = suchstring & Strings.Right(Space(99) & Format(sshoehe, "0.000"), 11)
                         ' Loop misclosure in mm. A start of 100.000 m and an end of 100.0042 m
-                        ' give shund = -4.2, printed negated as 4.2. Beyond 999 it prints as ***.
-                        shund = 1000.0 * (sshoehe - wsmittel)
-                        If Abs(shund) > 999 Then
+                        ' give schleifenwiderspruch = -4.2, printed negated as 4.2. Beyond 999 it prints
+                        ' as ***.
+                        schleifenwiderspruch = 1000.0 * (sshoehe - hoehe)
+                        If Abs(schleifenwiderspruch) > 999 Then
                             suchstring = suchstring & "   ***"
                         Else
-                            suchstring = suchstring & Strings.Right("            " & Format(-shund, "0.0"), 6)
+                            suchstring = suchstring & Strings.Right("            " & Format(-schleifenwiderspruch, "0.0"), 6)
                         End If
                         ' slinie1 is summed in metres, so dividing by 1000 passes kilometres.
-                        Call ZulWiderspruchSchleife(intland, fGrS, slinie1 / 1000.0, intMIN, intMAX, istest)
-                        ' A negative istest means no tolerance exists for this order. Only a text
+                        Call ZulWiderspruchSchleife(intland, fGrS, slinie1 / 1000.0, grenzeMin, grenzeMax, ergebnis)
+                        ' A negative ergebnis means no tolerance exists for this order. Only a text
                         ' line is printed then.
-                        If istest < 0 Then
+                        If ergebnis < 0 Then
                             fliste.Add(suchstring)
                             suchstring = Space(16) & "Zulässiger Schleifenwiderspruch " & fGrS & ". Ord. ist nicht definiert"
                             fliste.Add(suchstring)
@@ -457,12 +458,12 @@ Partial Public Class FrmMain
                             fliste.Add(suchstring)
                             suchstring = Space(16) & "Zulässiger Schleifenwiderspruch " & fGrS & ". Ord. "
                             suchstring = suchstring & Format(slinie1 / 1000.0, "0.0 Km ")
-                            suchstring = suchstring & Format(intMIN, "0.0 bis ") & Format(intMAX, "0.0 mm")
+                            suchstring = suchstring & Format(grenzeMin, "0.0 bis ") & Format(grenzeMax, "0.0 mm")
                             fliste.Add(suchstring)
                         End If
                         ' The flag is added to the tolerance line just printed by replacing the
                         ' last list entry.
-                        If shund < intMIN Or shund > intMAX Then
+                        If schleifenwiderspruch < grenzeMin Or schleifenwiderspruch > grenzeMax Then
                             suchstring = suchstring & Space(13) & "  Fehler Ss"
                             fliste(fliste.Count - 1) = suchstring
                         End If
@@ -473,11 +474,11 @@ Partial Public Class FrmMain
                 ' so the next run starts again from the foot point and not from the spur point.
                 If verlauf.kennung.IndexOf("F") >= 0 Then
                     pkz2alt = pkz2
-                    hoehe2alt = wsmittel
+                    hoehe2alt = hoehe
                 End If
                 If verlauf.kennung.IndexOf("S") >= 0 Then
                     pkz2 = pkz2alt
-                    wsmittel = hoehe2alt
+                    hoehe = hoehe2alt
                 End If
 
             End If
@@ -486,14 +487,14 @@ Partial Public Class FrmMain
         fliste.Add(New String("-", 120))
 
         alleart = 0 : alleartliste = 0
-        hinzähler = 0 : hsummeslinie = 0
-        rückzähler = 0 : rsummeslinie = 0
-        rhst = 0 : rhsummeslinie = 0
-        knotenzähler = 0 : knotensummeslinie = 0
-        schleifenzähler = 0 : schleifensummeslinie = 0
+        wiederholungszähler = 0 : wiederholungssummeslinie = 0
+        neumessungszähler = 0 : neumessungssummeslinie = 0
+        überschlagzähler = 0 : überschlagsummeslinie = 0
+        kontrollzähler = 0 : kontrollsummeslinie = 0
+        sonstigezähler = 0 : sonstigesummeslinie = 0
         nichtzähler = 0 : nichtsummeslinie = 0
         summezähler = 0 : summeslinie = 0
-        ReDim zeit(9)
+        ReDim streckenJeOrdnung(9)
 
         fliste.Add("Statistik:")
         fliste.Add("")
@@ -513,31 +514,31 @@ Partial Public Class FrmMain
                 ' Used runs are counted by messart: 1/6, 2/7, 3, 5/8 and 9 each get their own line
                 ' below. Other values count only in the total.
                 If strecke.messart = 1 Or strecke.messart = 6 Then
-                    hinzähler = hinzähler + 1
-                    hsummeslinie = hsummeslinie + strecke.weg
+                    wiederholungszähler = wiederholungszähler + 1
+                    wiederholungssummeslinie = wiederholungssummeslinie + strecke.weg
                 End If
                 If strecke.messart = 2 Or strecke.messart = 7 Then
-                    rückzähler = rückzähler + 1
-                    rsummeslinie = rsummeslinie + strecke.weg
+                    neumessungszähler = neumessungszähler + 1
+                    neumessungssummeslinie = neumessungssummeslinie + strecke.weg
                 End If
                 If strecke.messart = 3 Then
-                    rhst = rhst + 1
-                    rhsummeslinie = rhsummeslinie + strecke.weg
+                    überschlagzähler = überschlagzähler + 1
+                    überschlagsummeslinie = überschlagsummeslinie + strecke.weg
                 End If
                 If strecke.messart = 5 Or strecke.messart = 8 Then
-                    knotenzähler = knotenzähler + 1
-                    knotensummeslinie = knotensummeslinie + strecke.weg
+                    kontrollzähler = kontrollzähler + 1
+                    kontrollsummeslinie = kontrollsummeslinie + strecke.weg
                 End If
                 If strecke.messart = 9 Then
-                    schleifenzähler = schleifenzähler + 1
-                    schleifensummeslinie = schleifensummeslinie + strecke.weg
+                    sonstigezähler = sonstigezähler + 1
+                    sonstigesummeslinie = sonstigesummeslinie + strecke.weg
                 End If
 
                 alleart = alleart + 1
                 alleartliste = alleartliste + strecke.weg
-                ' zeit has indexes 0 to 9 and is indexed by genauigkeit. Other values throw
-                ' IndexOutOfRangeException.
-                zeit(strecke.genauigkeit) = zeit(strecke.genauigkeit) + 1
+                ' streckenJeOrdnung has indexes 0 to 9 and is indexed by genauigkeit. Other values
+                ' throw IndexOutOfRangeException.
+                streckenJeOrdnung(strecke.genauigkeit) = streckenJeOrdnung(strecke.genauigkeit) + 1
             End If
         Next
 
@@ -546,20 +547,20 @@ Partial Public Class FrmMain
         ' weg is in metres, so 12345 m prints as "  12.345 eKm". The empty format string gives the
         ' plain integer count.
         fliste.Add("Messung nach Linienverlauf..........:" & Strings.Right(Space(99) & Format(summeslinie / 1000.0, "0.000"), 8) & " eKm" & Strings.Right(Space(99) & Format(alleart, ""), 6) & " Strecken")
-        If hinzähler > 0 Then fliste.Add("- davon Wiederholungsmessungen......:" & Strings.Right(Space(99) & Format(hsummeslinie / 1000.0, "0.000"), 8) & " eKm" & Strings.Right(Space(99) & Format(hinzähler, ""), 6) & " Strecken")
-        If rückzähler > 0 Then fliste.Add("- davon Neumessungen................:" & Strings.Right(Space(99) & Format(rsummeslinie / 1000.0, "0.000"), 8) & " eKm" & Strings.Right(Space(99) & Format(rückzähler, ""), 6) & " Strecken")
-        If rhst > 0 Then fliste.Add("- davon Überschlagmessungen.........:" & Strings.Right(Space(99) & Format(rhsummeslinie / 1000.0, "0.000"), 8) & " eKm" & Strings.Right(Space(99) & Format(rhst, ""), 6) & " Strecken")
-        If knotenzähler > 0 Then fliste.Add("- davon Kontrollmessungen...........:" & Strings.Right(Space(99) & Format(knotensummeslinie / 1000.0, "0.000"), 8) & " eKm" & Strings.Right(Space(99) & Format(knotenzähler, ""), 6) & " Strecken")
-        If schleifenzähler > 0 Then fliste.Add("- davon Sonstige Messungen..........:" & Strings.Right(Space(99) & Format(schleifensummeslinie / 1000.0, "0.000"), 8) & " eKm" & Strings.Right(Space(99) & Format(schleifenzähler, ""), 6) & " Strecken")
+        If wiederholungszähler > 0 Then fliste.Add("- davon Wiederholungsmessungen......:" & Strings.Right(Space(99) & Format(wiederholungssummeslinie / 1000.0, "0.000"), 8) & " eKm" & Strings.Right(Space(99) & Format(wiederholungszähler, ""), 6) & " Strecken")
+        If neumessungszähler > 0 Then fliste.Add("- davon Neumessungen................:" & Strings.Right(Space(99) & Format(neumessungssummeslinie / 1000.0, "0.000"), 8) & " eKm" & Strings.Right(Space(99) & Format(neumessungszähler, ""), 6) & " Strecken")
+        If überschlagzähler > 0 Then fliste.Add("- davon Überschlagmessungen.........:" & Strings.Right(Space(99) & Format(überschlagsummeslinie / 1000.0, "0.000"), 8) & " eKm" & Strings.Right(Space(99) & Format(überschlagzähler, ""), 6) & " Strecken")
+        If kontrollzähler > 0 Then fliste.Add("- davon Kontrollmessungen...........:" & Strings.Right(Space(99) & Format(kontrollsummeslinie / 1000.0, "0.000"), 8) & " eKm" & Strings.Right(Space(99) & Format(kontrollzähler, ""), 6) & " Strecken")
+        If sonstigezähler > 0 Then fliste.Add("- davon Sonstige Messungen..........:" & Strings.Right(Space(99) & Format(sonstigesummeslinie / 1000.0, "0.000"), 8) & " eKm" & Strings.Right(Space(99) & Format(sonstigezähler, ""), 6) & " Strecken")
         If nichtzähler > 0 Then
             fliste.Add("Nicht verwendete Strecken...........:" & Strings.Right(Space(99) & Format(nichtsummeslinie / 1000.0, "0.000"), 8) & " eKm" & Strings.Right(Space(99) & Format(nichtzähler, ""), 6) & " Strecken")
         End If
         fliste.Add("")
-        For iart1 = 0 To 9
-            If zeit(iart1) > 0 Then
-                fliste.Add("Messungen " & iart1 & ". Ordnung................:" & Strings.Right(Space(99) & Format(zeit(iart1), "0"), 8) & " Strecken")
+        For i = 0 To 9
+            If streckenJeOrdnung(i) > 0 Then
+                fliste.Add("Messungen " & i & ". Ordnung................:" & Strings.Right(Space(99) & Format(streckenJeOrdnung(i), "0"), 8) & " Strecken")
             End If
-        Next iart1
+        Next i
         fliste.Add("")
 
         'Mittlerer Kilometerfehler Ss
@@ -571,16 +572,16 @@ Partial Public Class FrmMain
         End If
         fliste.Add("")
 
-        ' The shares are counted over alleartgrenzt, the pair total passed to StreckenVergleich
+        ' The shares are counted over summePaare, the pair total passed to StreckenVergleich
         ' alongside these counters.
-        fliste.Add("Innerhalb der 1. Fehlerhälfte.......:" & Strings.Right(Space(99) & Format(halbgrenzt1, "0"), 8) & " Streckenpaar(e) =" & Strings.Right(Space(99) & Format(halbgrenzt1 / alleartgrenzt * 100, "0.0"), 5) & " %")
-        fliste.Add("Innerhalb der 2. Fehlerhälfte.......:" & Strings.Right(Space(99) & Format(halbgrenzt2, "0"), 8) & " Streckenpaar(e) =" & Strings.Right(Space(99) & Format(halbgrenzt2 / alleartgrenzt * 100, "0.0"), 5) & " %")
+        fliste.Add("Innerhalb der 1. Fehlerhälfte.......:" & Strings.Right(Space(99) & Format(summeHaelfte1, "0"), 8) & " Streckenpaar(e) =" & Strings.Right(Space(99) & Format(summeHaelfte1 / summePaare * 100, "0.0"), 5) & " %")
+        fliste.Add("Innerhalb der 2. Fehlerhälfte.......:" & Strings.Right(Space(99) & Format(summeHaelfte2, "0"), 8) & " Streckenpaar(e) =" & Strings.Right(Space(99) & Format(summeHaelfte2 / summePaare * 100, "0.0"), 5) & " %")
         fliste.Add("")
-        fliste.Add("Innerhalb der 1. Fehlerdrittel......:" & Strings.Right(Space(99) & Format(dritteltdengrenzt1, "0"), 8) & " Streckenpaar(e) =" & Strings.Right(Space(99) & Format(dritteltdengrenzt1 / alleartgrenzt * 100, "0.0"), 5) & " %")
-        fliste.Add("Innerhalb der 2. Fehlerdrittel......:" & Strings.Right(Space(99) & Format(dritteltdengrenzt2, "0"), 8) & " Streckenpaar(e) =" & Strings.Right(Space(99) & Format(dritteltdengrenzt2 / alleartgrenzt * 100, "0.0"), 5) & " %")
-        fliste.Add("Innerhalb der 3. Fehlerdrittel......:" & Strings.Right(Space(99) & Format(dritteltdengrenzt3, "0"), 8) & " Streckenpaar(e) =" & Strings.Right(Space(99) & Format(dritteltdengrenzt3 / alleartgrenzt * 100, "0.0"), 5) & " %")
+        fliste.Add("Innerhalb der 1. Fehlerdrittel......:" & Strings.Right(Space(99) & Format(summeDrittel1, "0"), 8) & " Streckenpaar(e) =" & Strings.Right(Space(99) & Format(summeDrittel1 / summePaare * 100, "0.0"), 5) & " %")
+        fliste.Add("Innerhalb der 2. Fehlerdrittel......:" & Strings.Right(Space(99) & Format(summeDrittel2, "0"), 8) & " Streckenpaar(e) =" & Strings.Right(Space(99) & Format(summeDrittel2 / summePaare * 100, "0.0"), 5) & " %")
+        fliste.Add("Innerhalb der 3. Fehlerdrittel......:" & Strings.Right(Space(99) & Format(summeDrittel3, "0"), 8) & " Streckenpaar(e) =" & Strings.Right(Space(99) & Format(summeDrittel3 / summePaare * 100, "0.0"), 5) & " %")
         fliste.Add("")
-        fliste.Add("Grenzwertüberschreitung(en).........:" & Strings.Right(Space(99) & Format(diegrenzt, "0"), 8) & " Streckenpaar(e) =" & Strings.Right(Space(99) & Format(diegrenzt / alleartgrenzt * 100, "0.0"), 5) & " %")
+        fliste.Add("Grenzwertüberschreitung(en).........:" & Strings.Right(Space(99) & Format(summeFehler, "0"), 8) & " Streckenpaar(e) =" & Strings.Right(Space(99) & Format(summeFehler / summePaare * 100, "0.0"), 5) & " %")
 
         fliste.Add(New String("-", 120))
         fliste.Add("Verwendete Abkürzungen:")

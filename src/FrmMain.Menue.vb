@@ -36,7 +36,7 @@ Partial Public Class FrmMain
 
         Dim ordnungsdatei As String = Path.GetDirectoryName(strMesDat) & "\" & Path.GetFileNameWithoutExtension(strMesDat) & ".lvz.txt"
         Dim land As Integer = 0
-        Dim der As String = ""
+        Dim landCode As String = ""
         Dim trenner() As Char = {","c}
         Me.Cursor = Cursors.WaitCursor
         ' Both checks always run, because their results are added rather than joined with AndAlso,
@@ -47,10 +47,10 @@ Partial Public Class FrmMain
             Dim eingabe() As String = cmbLand.Text.Split(trenner, StringSplitOptions.RemoveEmptyEntries)
             If eingabe.Count > 1 Then
                 land = CInt(eingabe(0))
-                der = eingabe(1)
+                landCode = eingabe(1)
                 ' The selected loop tolerance must be numeric, because its text is converted with
                 ' CInt.
-                Linienverzeichnis(ordnungsdatei, strMesDat, strLinDat, strSlfDat, land, der, CInt(cmbFehlergrenzeSchleife.Text))
+                Linienverzeichnis(ordnungsdatei, strMesDat, strLinDat, strSlfDat, land, landCode, CInt(cmbFehlergrenzeSchleife.Text))
                 ' The cursor is reset before the editor opens, so the wait cursor does not stay on
                 ' while the result is shown.
                 Me.Cursor = Cursors.Default
@@ -120,9 +120,9 @@ Partial Public Class FrmMain
         End If
         ' Cancelling the dialog leaves the path unset, so no point list is produced.
         If File.Exists(strMesDat) Then
-            Dim sFilename As String = Path.GetDirectoryName(strMesDat) & "\" & Path.GetFileNameWithoutExtension(strMesDat) & ".pkt.txt"
-            Punktliste_Erstellen(sFilename, strMesDat)
-            DateiImEditorÖffnen(sFilename)
+            Dim pktDatei As String = Path.GetDirectoryName(strMesDat) & "\" & Path.GetFileNameWithoutExtension(strMesDat) & ".pkt.txt"
+            Punktliste_Erstellen(pktDatei, strMesDat)
+            DateiImEditorÖffnen(pktDatei)
         End If
     End Sub
 #End Region

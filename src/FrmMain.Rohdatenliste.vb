@@ -18,29 +18,29 @@ Partial Public Class FrmMain
         Dim kl As New List(Of TStrecke)
         Dim fl As New List(Of String)
         Dim txt As String = ""
-        Dim pl As New List(Of String)
+        Dim fehlerliste As New List(Of String)
         Dim kli As New List(Of Integer)
         Dim wegsum As Integer
         Dim slaenge As Integer
         Dim ptemp As Integer
-        Dim kol As Integer
+        Dim anzahlStrecken As Integer
         Dim kz As Boolean, kza As Boolean
-        Dim stemp As Integer
+        Dim fgr As Integer
         Dim ttemp As Integer
-        Dim fehler As Double
-        Dim sma As Double
-        Dim ssum As Integer
-        Dim wssum As Double
-        Dim wsmax As Double
-        Dim vgl As Double
-        Dim ttest As Boolean
+        Dim diff As Double
+        Dim weg As Double
+        Dim summePaare As Integer
+        Dim wsMax As Double
+        Dim ws As Double
+        Dim wsMin As Double
+        Dim ok As Boolean
         Dim nr1 As Integer, nr2 As Integer, nrd As Integer
         Dim e As TStrecke, e1 As TStrecke, e2 As TStrecke
         Dim gesamtstrecken As Double
         Dim ergebnis As Integer
-        Dim viertel0 As Integer, viertel1 As Integer
-        Dim viertel00 As Integer, viertel01 As Integer, viertel02 As Integer
-        Dim vgw As Integer
+        Dim summeHaelfte1 As Integer, summeHaelfte2 As Integer
+        Dim summeDrittel1 As Integer, summeDrittel2 As Integer, summeDrittel3 As Integer
+        Dim summeFehler As Integer
 
         fliste.Add("========================================================================================================================")
         fliste.Add("Zalvetix (" & Versionen.Versionsnummer & ") - Rohdatenzusammenstellung")
@@ -76,32 +76,32 @@ Partial Public Class FrmMain
         slaenge = 0
         ptemp = 0
         wegsum = 0
-        stemp = 0
+        fgr = 0
         ttemp = 0
-        fehler = 0.0
-        sma = 0.0
-        wssum = 0.0
-        vgl = 0.0
+        diff = 0.0
+        weg = 0.0
+        wsMax = 0.0
+        wsMin = 0.0
         gesamtstrecken = 0
-        ttest = True
-        ssum = 0
-        kol = 0
-        viertel0 = 0
-        viertel1 = 0
-        viertel00 = 0
-        viertel01 = 0
-        viertel02 = 0
-        vgw = 0
-        wsmax = 0.0
-        ' kol and gesamtstrecken count every record in kl. For example, a weg of 850 m adds 0.850
-        ' eKm.
+        ok = True
+        summePaare = 0
+        anzahlStrecken = 0
+        summeHaelfte1 = 0
+        summeHaelfte2 = 0
+        summeDrittel1 = 0
+        summeDrittel2 = 0
+        summeDrittel3 = 0
+        summeFehler = 0
+        ws = 0.0
+        ' anzahlStrecken and gesamtstrecken count every record in kl. For example, a weg of 850 m
+        ' adds 0.850 eKm.
         For f = 0 To kl.Count - 1
             kz = False
             kza = False
             e1 = kl(f)
             ' Reset so that e2 holds an empty record whenever fewer than two runs match.
             e2 = New TStrecke()
-            kol = kol + 1
+            anzahlStrecken = anzahlStrecken + 1
             gesamtstrecken = gesamtstrecken + (e1.weg / 1000.0)
             ' Fills kli with the indices of the matching runs. The messages below treat nr2 as
             ' runs from point 1 to point 2 and nrd as runs in the reverse direction.
@@ -161,37 +161,37 @@ Partial Public Class FrmMain
             ' Only codes 1 to 4 with a single run are listed in the error file.
             If nr1 = 1 And kl(f).genauigkeit > 0 And kl(f).genauigkeit < 5 Then
                 fliste.Add("2. Messung fehlt")
-                pl.Add(kl(f).apkz & " -> " & kl(f).epkz & " 2. Messung fehlt")
+                fehlerliste.Add(kl(f).apkz & " -> " & kl(f).epkz & " 2. Messung fehlt")
             End If
             ' e1 becomes the first match. With no match it stays kl(f), and the check and abort
             ' searches below then use kl(f)'s points.
             If nr1 > 0 Then e1 = kl(kli(0))
             If nr1 > 1 Then e2 = kl(kli(1))
-            ' Pairs are compared only with exactly one run in each direction. ssum and the
+            ' Pairs are compared only with exactly one run in each direction. summePaare and the
             ' distribution counters change only through this call.
             If nr2 = 1 And nrd = 1 Then
-                ergebnis = StreckenVergleich(e1, e2, fehler, sma, intland, stemp, wsmax, vgl, wssum, ttest, ssum, viertel0, viertel1, viertel00, viertel01, viertel02, vgw)
+                ergebnis = StreckenVergleich(e1, e2, diff, weg, intland, fgr, ws, wsMin, wsMax, ok, summePaare, summeHaelfte1, summeHaelfte2, summeDrittel1, summeDrittel2, summeDrittel3, summeFehler)
                 txt = Space(30)
-                txt = txt & Strings.Right("           " & Format(fehler, "0.00000"), 11)
-                txt = txt & Strings.Right("           " & Format(sma, "0"), 5)
-                txt = txt & Strings.Right("           " & Format(stemp, "0"), 4)
-                txt = txt & Strings.Right("           " & Format(wsmax, "0"), 6)
+                txt = txt & Strings.Right("           " & Format(diff, "0.00000"), 11)
+                txt = txt & Strings.Right("           " & Format(weg, "0"), 5)
+                txt = txt & Strings.Right("           " & Format(fgr, "0"), 4)
+                txt = txt & Strings.Right("           " & Format(ws, "0"), 6)
                 ' Only result 0 prints the comparison values. For -1 and -2 no numeric line is
-                ' written, and stemp 7 suppresses the message.
+                ' written, and fgr 7 suppresses the message.
                 Select Case ergebnis
                     Case 0
-                        txt = txt & Strings.Right("           " & Format(vgl, "0"), 6)
-                        txt = txt & Strings.Right("           " & Format(wssum, "0"), 5)
+                        txt = txt & Strings.Right("           " & Format(wsMin, "0"), 6)
+                        txt = txt & Strings.Right("           " & Format(wsMax, "0"), 5)
                         fliste.Add(txt)
-                        If ttest = False Then
+                        If ok = False Then
                             fliste.Add("Fehlergrenze überschritten")
                         End If
                     Case -1
-                        If stemp <> 7 Then
+                        If fgr <> 7 Then
                             fliste.Add("Fehlergrenze (Stelle) unbekannt")
                         End If
                     Case -2
-                        If stemp <> 7 Then
+                        If fgr <> 7 Then
                             fliste.Add("Fehlergrenze (Ordnung) unbekannt")
                         End If
                 End Select
@@ -277,7 +277,7 @@ Partial Public Class FrmMain
                 fliste.Add("------------------------------------------------------------------------------------------------------------------------")
             End If
         Next f
-        txt = Strings.Right("         " & Format(kol, "0"), 5) & " Strecken"
+        txt = Strings.Right("         " & Format(anzahlStrecken, "0"), 5) & " Strecken"
         txt = txt & " = " & Format(gesamtstrecken, "0.000") & " eKm"
         fliste.Add(txt)
         fliste.Add("")
@@ -296,33 +296,33 @@ Partial Public Class FrmMain
             fliste.Add(txt)
         End If
         fliste.Add("")
-        ' The shares use ssum as the base. For example, viertel0 = 3 with ssum = 12 gives 25.0 %.
-        ' Because / is floating division, ssum = 0 raises no exception and the percentage prints
-        ' as NaN.
-        txt = Strings.Right("         " & Format(viertel0, "0"), 5)
-        txt = txt & " (" & Strings.Right("         " & Format(100 * viertel0 / ssum, "0.0"), 5) & " %)"
+        ' The shares use summePaare as the base. For example, summeHaelfte1 = 3 with summePaare = 12
+        ' gives 25.0 %. Because / is floating division, summePaare = 0 raises no exception and the
+        ' percentage prints as NaN.
+        txt = Strings.Right("         " & Format(summeHaelfte1, "0"), 5)
+        txt = txt & " (" & Strings.Right("         " & Format(100 * summeHaelfte1 / summePaare, "0.0"), 5) & " %)"
         txt = txt & " Streckenpaar(e) innerhalb der 1. Fehlerhälfte"
         fliste.Add(txt)
-        txt = Strings.Right("         " & Format(viertel1, "0"), 5)
-        txt = txt & " (" & Strings.Right("         " & Format(100 * viertel1 / ssum, "0.0"), 5) & " %)"
+        txt = Strings.Right("         " & Format(summeHaelfte2, "0"), 5)
+        txt = txt & " (" & Strings.Right("         " & Format(100 * summeHaelfte2 / summePaare, "0.0"), 5) & " %)"
         txt = txt & " Streckenpaar(e) innerhalb der 2. Fehlerhälfte"
         fliste.Add(txt)
         fliste.Add("")
-        txt = Strings.Right("         " & Format(viertel00, "0"), 5)
-        txt = txt & " (" & Strings.Right("         " & Format(100 * viertel00 / ssum, "0.0"), 5) & " %)"
+        txt = Strings.Right("         " & Format(summeDrittel1, "0"), 5)
+        txt = txt & " (" & Strings.Right("         " & Format(100 * summeDrittel1 / summePaare, "0.0"), 5) & " %)"
         txt = txt & " Streckenpaar(e) innerhalb der 1. Fehlerdrittel"
         fliste.Add(txt)
-        txt = Strings.Right("         " & Format(viertel01, "0"), 5)
-        txt = txt & " (" & Strings.Right("         " & Format(100 * viertel01 / ssum, "0.0"), 5) & " %)"
+        txt = Strings.Right("         " & Format(summeDrittel2, "0"), 5)
+        txt = txt & " (" & Strings.Right("         " & Format(100 * summeDrittel2 / summePaare, "0.0"), 5) & " %)"
         txt = txt & " Streckenpaar(e) innerhalb der 2. Fehlerdrittel"
         fliste.Add(txt)
-        txt = Strings.Right("         " & Format(viertel02, "0"), 5)
-        txt = txt & " (" & Strings.Right("         " & Format(100 * viertel02 / ssum, "0.0"), 5) & " %)"
+        txt = Strings.Right("         " & Format(summeDrittel3, "0"), 5)
+        txt = txt & " (" & Strings.Right("         " & Format(100 * summeDrittel3 / summePaare, "0.0"), 5) & " %)"
         txt = txt & " Streckenpaar(e) innerhalb der 3. Fehlerdrittel"
         fliste.Add(txt)
         fliste.Add("")
-        txt = Strings.Right("         " & Format(vgw, "0"), 5)
-        txt = txt & " (" & Strings.Right("         " & Format(100 * vgw / ssum, "0.0"), 5) & " %)"
+        txt = Strings.Right("         " & Format(summeFehler, "0"), 5)
+        txt = txt & " (" & Strings.Right("         " & Format(100 * summeFehler / summePaare, "0.0"), 5) & " %)"
         txt = txt & " Fehlergrenzwertüberschreitung(en)"
         fliste.Add(txt)
         fliste.Add("------------------------------------------------------------------------------------------------------------------------")
@@ -348,12 +348,12 @@ Partial Public Class FrmMain
         ' The report is always saved. The error file is written only when at least one section
         ' lacks its second measurement.
         SaveListe(fliste, ergDatei)
-        If pl.Count > 0 Then
+        If fehlerliste.Count > 0 Then
             ' Insert(0) puts lines in reverse, so the result reads separator, title, separator.
-            pl.Insert(0, "========================================================================================================================")
-            pl.Insert(0, "Zalvetix (" & Versionen.Versionsnummer & ") - Fehlerdatei")
-            pl.Insert(0, "========================================================================================================================")
-            SaveListe(pl, errDatei)
+            fehlerliste.Insert(0, "========================================================================================================================")
+            fehlerliste.Insert(0, "Zalvetix (" & Versionen.Versionsnummer & ") - Fehlerdatei")
+            fehlerliste.Insert(0, "========================================================================================================================")
+            SaveListe(fehlerliste, errDatei)
         End If
         Return 0
 

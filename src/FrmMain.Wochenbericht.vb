@@ -9,13 +9,13 @@ Partial Public Class FrmMain
     Dim tagliste As New List(Of TMesstag)
 
     Dim str As New TStrecke                         '! aktuelle Strecke
-    Dim maek As New TStrecke
+    Dim partner As New TStrecke
     Dim s As String                                 '! aktuelle Zeile
     Dim code As String
     Dim name As String
     Dim akt As Integer
 
-    Dim tageskm As Double
+    Dim mittelweg As Double
     Dim z As Double
 
     Dim druckBeob As Boolean = False                '! Flag für das Ausdrucken des Beobachters
@@ -39,10 +39,10 @@ Partial Public Class FrmMain
     Dim summeWocheSSanz As Integer = 0
     Dim summeWocheSSdiff As Double = 0.0
 
-    Dim summeNegativStr As Integer = 0
-    Dim summeNegativAnz As Integer = 0
-    Dim summeNegativWeg As Double = 0.0
-    Dim summeNegativAbbruch As Integer = 0
+    Dim summeGesamtStr As Integer = 0
+    Dim summeGesamtAnz As Integer = 0
+    Dim summeGesamtWeg As Double = 0.0
+    Dim summeGesamtAbbruch As Integer = 0
 
     ' fliste is not cleared here; the report appends to whatever it already holds.
     ' GetLastWriteTime returns a placeholder time instead of throwing when a file is missing, so
@@ -55,8 +55,8 @@ Partial Public Class FrmMain
 
     Dim lastWoche As Integer
     Dim aktDatum, aktTag As String
-    Dim staende As Double
-    Dim linmax As Integer
+    Dim kmFehler As Double
+    Dim kmPaare As Integer
 
     If Not System.IO.File.Exists(datDatei) Then
       fliste.Add("Datendatei nicht gefunden. Abbruch.")
@@ -176,9 +176,9 @@ Partial Public Class FrmMain
 
       ' These totals are never reset. They cover every section in the file and feed the final
       ' summary line.
-      summeNegativStr += str.staende
-      summeNegativAnz += 1
-      summeNegativWeg += str.weg
+      summeGesamtStr += str.staende
+      summeGesamtAnz += 1
+      summeGesamtWeg += str.weg
 
       ' Direction 9 marks an aborted run. Its weg is also added, rounded by CInt, to the abort
       ' column. The run still counts in the station, count and distance totals above, and it is
@@ -186,40 +186,40 @@ Partial Public Class FrmMain
       If str.richtung = 9 Then
         summeTagAbbruch += CInt(str.weg)
         summeWocheAbbruch += CInt(str.weg)
-        summeNegativAbbruch += CInt(str.weg)
+        summeGesamtAbbruch += CInt(str.weg)
       End If
 
       If str.richtung <> 9 Then
         ' Only measurement types 1, 2, 6 and 7 take part in the pair search.
         If ((str.messart = 1) Or (str.messart = 2) Or (str.messart = 6) Or (str.messart = 7)) Then
           For j = i + 1 To arliste.Count - 1
-            maek = arliste(j)
-            If maek.richtung <> 9 Then
-              If ((maek.messart = 1) Or (maek.messart = 2) Or (maek.messart = 6) Or (maek.messart = 7)) Then
+            partner = arliste(j)
+            If partner.richtung <> 9 Then
+              If ((partner.messart = 1) Or (partner.messart = 2) Or (partner.messart = 6) Or (partner.messart = 7)) Then
                 ' A back-and-forth pair is the same section measured in both directions (start and
                 ' end points swapped). The search starts at i + 1, so each pair is counted once,
                 ' at its earlier entry in date order.
-                If (str.apkz = maek.epkz) And (str.epkz = maek.apkz) Then
-                  tageskm = (str.weg + maek.weg) / 2.0
-                  z = str.dh + maek.dh
-                  If tageskm < 200.0 Then
+                If (str.apkz = partner.epkz) And (str.epkz = partner.apkz) Then
+                  mittelweg = (str.weg + partner.weg) / 2.0
+                  z = str.dh + partner.dh
+                  If mittelweg < 200.0 Then
                     ' Below 200 m the squared misclosure is weighted by 10 - 25 * km. For example,
-                    ' weg 150 and 150 gives tageskm 150 and factor 10 - 3.75 = 6.25, so a dh sum
+                    ' weg 150 and 150 gives mittelweg 150 and factor 10 - 3.75 = 6.25, so a dh sum
                     ' of 0.4 gives z = 0.16 * 6.25 = 1.0.
-                    z = z * z * (10.0 + -25.0 * (tageskm / 1000.0))
+                    z = z * z * (10.0 + -25.0 * (mittelweg / 1000.0))
                   Else
                     ' From 200 m on, the squared misclosure is divided by the length in km. For
-                    ' example, tageskm 500 gives z = (dh sum)² / 0.5.
-                    z = z * z / (tageskm / 1000.0)
+                    ' example, mittelweg 500 gives z = (dh sum)² / 0.5.
+                    z = z * z / (mittelweg / 1000.0)
                   End If
                   ' A pair counts toward the day only when both runs share datumstr, and toward
                   ' the week only when they share woche. A pair spanning two days still counts for
                   ' the week.
-                  If str.datumstr = maek.datumstr Then
+                  If str.datumstr = partner.datumstr Then
                     summeTagSSanz += 1
                     summeTagSSdiff += z
                   End If
-                  If str.woche = maek.woche Then
+                  If str.woche = partner.woche Then
                     summeWocheSSanz += 1
                     summeWocheSSdiff += z
                   End If
@@ -242,17 +242,17 @@ Partial Public Class FrmMain
 
     Wochenbericht_Woche_Ende(fliste, summeWocheStr, summeWocheAnz, summeWocheWeg, summeWocheAbbruch, summeWocheSSanz, summeWocheSSdiff)
 
-    s = Strings.Right("            " & summeNegativStr.ToString, 7)
-    s = s & Strings.Right("            " & summeNegativAnz.ToString, 7)
-    s = s & Strings.Right("            " & Format(summeNegativWeg / 1000.0, "0.00"), 10)
-    s = s & Strings.Right("            " & Format(summeNegativAbbruch / 1000.0, "0.00"), 10)
+    s = Strings.Right("            " & summeGesamtStr.ToString, 7)
+    s = s & Strings.Right("            " & summeGesamtAnz.ToString, 7)
+    s = s & Strings.Right("            " & Format(summeGesamtWeg / 1000.0, "0.00"), 10)
+    s = s & Strings.Right("            " & Format(summeGesamtAbbruch / 1000.0, "0.00"), 10)
 
-    staende = 0.0
-    linmax = 0
-    Kilometerfehler(arliste, staende, linmax)
-    ' The Kilometerfehler column is appended only when it reports linmax > 0.
-    If linmax > 0 Then
-      s = s & Strings.Right("           " & Format(staende, "0.00"), 10)
+    kmFehler = 0.0
+    kmPaare = 0
+    Kilometerfehler(arliste, kmFehler, kmPaare)
+    ' The Kilometerfehler column is appended only when it reports kmPaare > 0.
+    If kmPaare > 0 Then
+      s = s & Strings.Right("           " & Format(kmFehler, "0.00"), 10)
     End If
 
     fliste.Add("Summen/Ss aller Messungen     " & s)
@@ -272,7 +272,7 @@ Partial Public Class FrmMain
     lastWoche = str.woche
   End Sub
 
-  Private Sub Wochenbericht_Woche_Ende(fliste As List(Of String), ByRef summeWocheAnz As Integer, ByRef summeWocheStr As Integer, ByRef summeWocheWeg As Double, ByRef summeWocheAbbruch As Integer, ByRef summeWocheSSanz As Integer, ByRef summeWocheSSdiff As Double)
+  Private Sub Wochenbericht_Woche_Ende(fliste As List(Of String), ByRef summeWocheStr As Integer, ByRef summeWocheAnz As Integer, ByRef summeWocheWeg As Double, ByRef summeWocheAbbruch As Integer, ByRef summeWocheSSanz As Integer, ByRef summeWocheSSdiff As Double)
     Dim s As String
     Dim SS As Double
 
@@ -282,9 +282,9 @@ Partial Public Class FrmMain
       SS = Math.Sqrt(summeWocheSSdiff / summeWocheSSanz / 4.0)
     End If
 
-    If summeWocheAnz > 0 Then
-      s = Strings.Right("            " & summeWocheAnz.ToString, 7)
-      s = s & Strings.Right("            " & summeWocheStr.ToString, 7)
+    If summeWocheStr > 0 Then
+      s = Strings.Right("            " & summeWocheStr.ToString, 7)
+      s = s & Strings.Right("            " & summeWocheAnz.ToString, 7)
       s = s & Strings.Right("            " & Format(summeWocheWeg / 1000.0, "0.00"), 10)
       s = s & Strings.Right("            " & Format(summeWocheAbbruch / 1000.0, "0.00"), 10)
       If summeWocheSSanz > 0 Then
@@ -294,8 +294,8 @@ Partial Public Class FrmMain
       fliste.Add("Summen/Ss                     " & s)
       fliste.Add("------------------------------------------------------------------------------------------------------------------------")
     End If
-    summeWocheAnz = 0
     summeWocheStr = 0
+    summeWocheAnz = 0
     summeWocheWeg = 0.0
     summeWocheAbbruch = 0
     summeWocheSSanz = 0
@@ -303,7 +303,7 @@ Partial Public Class FrmMain
   End Sub
 
   Private Sub Wochenbericht_Tag_Next(ByVal str As TStrecke, fliste As List(Of String), ByRef lastDatum As String, ByRef lastTag As String, ByRef tempMin As Integer, ByRef tempMax As Integer,
-                                     ByRef bedeMin As Integer, ByRef bedeMax As Integer, ByRef summeTagAnz As Integer, ByRef summeTagStr As Integer, ByRef summeTagWeg As Double,
+                                     ByRef bedeMin As Integer, ByRef bedeMax As Integer, ByRef summeTagStr As Integer, ByRef summeTagAnz As Integer, ByRef summeTagWeg As Double,
                                      ByRef summeTagAbbruch As Integer, ByRef summeTagSSanz As Integer, ByRef summeTagSSdiff As Double)
     Dim SS As Double
 
@@ -322,8 +322,8 @@ Partial Public Class FrmMain
     s = s & "  " & Strings.Right("00" & bedeMin.ToString, 2)
     s = s & ".." & Strings.Right("00" & bedeMax.ToString, 2)
 
-    s = s & Strings.Right("            " & summeTagAnz.ToString, 7)
     s = s & Strings.Right("            " & summeTagStr.ToString, 7)
+    s = s & Strings.Right("            " & summeTagAnz.ToString, 7)
     s = s & Strings.Right("            " & Format(summeTagWeg / 1000.0, "0.00"), 10)
     s = s & Strings.Right("            " & Format(summeTagAbbruch / 1000.0, "0.00"), 10)
     If summeTagSSanz > 0 Then
@@ -341,8 +341,8 @@ Partial Public Class FrmMain
     bedeMin = 99
     bedeMax = 0
 
-    summeTagAnz = 0
     summeTagStr = 0
+    summeTagAnz = 0
     summeTagWeg = 0.0
     summeTagAbbruch = 0
     summeTagSSanz = 0

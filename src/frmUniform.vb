@@ -1011,16 +1011,15 @@ Public Class FrmUniform
         Dim qzeile As String = ""
         Dim zeilecurr As String = Space(99)
 
-        ' In this parser nrstrecken holds the line layout, not a count: 1 after "Zugbeginn" at
-        ' column 21, 2 after "Zugbeginn" at column 8, and 0 after "Zugende". Headers and readings
-        ' are parsed only while it is 1 or 2.
-        Dim nrstrecken As Integer = 0               ' aktuelle vorwärts/rückwärts
+        ' The line layout: 1 after "Zugbeginn" at column 21, 2 after "Zugbeginn" at column 8, and 0
+        ' after "Zugende". Headers and readings are parsed only while it is 1 or 2.
+        Dim zugformat As Integer = 0                ' aktuelle vorwärts/rückwärts
         ' Counts the strecken closed by "Zugende". It becomes their number in the output, starting
         ' at 1.
-        Dim nrstaende As Integer = 0                ' Streckenzähler
+        Dim nrstrecken As Integer = 0                ' Streckenzähler
         ' Zero-based index of the last stand in the current strecke. Standzuordnung uses its
         ' parity to choose the reading order.
-        Dim nrloops As Integer = -1                 ' Anzahl Vertikalloops
+        Dim nrstaende As Integer = -1               ' Anzahl Vertikalloops
         Dim nrablesungen As Integer = -1            ' Ablesungszähler
 
         Dim strecke As TStrecke
@@ -1047,32 +1046,32 @@ Public Class FrmUniform
                 If qzeile.Length > 29 Then
 
                     'neue Strecke starten ?
-                    If qzeile.IndexOf("Zugbeginn") = 21 Then nrstrecken = 1
-                    If qzeile.IndexOf("Zugbeginn") = 8 Then nrstrecken = 2
+                    If qzeile.IndexOf("Zugbeginn") = 21 Then zugformat = 1
+                    If qzeile.IndexOf("Zugbeginn") = 8 Then zugformat = 2
 
                     'Strecke beendet ?
                     If qzeile.IndexOf("Zugende") > 0 Then
 
-                        nrstrecken = 0
-                        nrstaende = nrstaende + 1
-                        If nrstaende > 0 Then
+                        zugformat = 0
+                        nrstrecken = nrstrecken + 1
+                        If nrstrecken > 0 Then
 
                             ' vorheriger Stand abschließen
                             If nrablesungen > 0 Then
-                                nrloops = nrloops + 1
-                                Standzuordnung(fliste, strecke, nrloops, nrablesungen, zw, abl)
+                                nrstaende = nrstaende + 1
+                                Standzuordnung(fliste, strecke, nrstaende, nrablesungen, zw, abl)
                             End If
 
                             ' letzte Strecke schließen and add to list
-                            strecke.strecke = nrstaende
-                            strecke.staende = nrloops + 1
+                            strecke.strecke = nrstrecken
+                            strecke.staende = nrstaende + 1
                             StreckeBilden(fliste, dliste, strecke)
 
                             'nächste Strecke initialisieren
                             strecke.version = 11
                             strecke.staende = 0
                             strecke.stand.Clear()
-                            nrloops = -1
+                            nrstaende = -1
                             nrablesungen = -1
                         End If
                     End If
@@ -1084,7 +1083,7 @@ Public Class FrmUniform
                     '   .........1..v.../../////../../../../..
                     '   ........................................
                     ' Zugbeginn bei 21
-                    If nrstrecken = 1 And qzeile.Substring(23, 1) = "." And qzeile.Substring(26, 1) <> "." Then
+                    If zugformat = 1 And qzeile.Substring(23, 1) = "." And qzeile.Substring(26, 1) <> "." Then
                         If qzeile.Substring(23, 1) = "." Then
                             headerNr = CInt(qzeile.Substring(21, 2))
                             headerTxt = qzeile.Substring(24, 6)
@@ -1099,7 +1098,7 @@ Public Class FrmUniform
                     End If
 
                     ' ab Zugbeginn bei 8
-                    If nrstrecken = 2 And qzeile.Substring(10, 1) = "." And qzeile.Substring(13, 1) <> "." Then
+                    If zugformat = 2 And qzeile.Substring(10, 1) = "." And qzeile.Substring(13, 1) <> "." Then
                         If qzeile.Substring(10, 1) = "." Then
                             headerNr = CInt(qzeile.Substring(8, 2))
                             headerTxt = qzeile.Substring(11, 6)
@@ -1126,16 +1125,16 @@ Public Class FrmUniform
                     '  60.0300=150.1278 1676 E 250 335 E 165 190L 230+0736 6337@@@@@@@@ @@@@@@
 
                     ' nur bei bekannter Houngskonstante
-                    If (qzeile.IndexOf("Lr") > 0 Or qzeile.IndexOf("Lv") > 0) AndAlso (nrstrecken = 1 And qzeile.Substring(29, 1) <> "#" Or nrstrecken = 2 And qzeile.Substring(16, 1) <> "#") Then
+                    If (qzeile.IndexOf("Lr") > 0 Or qzeile.IndexOf("Lv") > 0) AndAlso (zugformat = 1 And qzeile.Substring(29, 1) <> "#" Or zugformat = 2 And qzeile.Substring(16, 1) <> "#") Then
 
                         nrablesungen = nrablesungen + 1
                         If nrablesungen > 1 Then
-                            nrloops = nrloops + 1
-                            Standzuordnung(fliste, strecke, nrloops, nrablesungen, zw, abl)
+                            nrstaende = nrstaende + 1
+                            Standzuordnung(fliste, strecke, nrstaende, nrablesungen, zw, abl)
                             nrablesungen = 0
                         End If
 
-                        If nrstrecken = 1 Then
+                        If zugformat = 1 Then
                             ' The field is read with a decimal point. Turning it into a comma lets
                             ' CDbl parse it only when the current culture uses the comma as
                             ' decimal separator, as a German Windows does. Under a point culture
@@ -1147,7 +1146,7 @@ Public Class FrmUniform
                             abl(nrablesungen) = CLng(CDbl(qzeile.Substring(51, 15).Replace(".", ",")) * 100000D)
                         End If
 
-                        If nrstrecken = 2 Then
+                        If zugformat = 2 Then
                             zw(nrablesungen) = CDbl(qzeile.Substring(52, 14).Replace(".", ","))
                             abl(nrablesungen) = CLng(CDbl(qzeile.Substring(38, 12).Replace(".", ",")) * 100000D)
                         End If
