@@ -14,8 +14,8 @@ Partial Public Class FrmMain
     Public Function Linienverzeichnis(ByVal errDatei As String, ByVal datDatei As String, ByVal linDatei As String, ByVal schDatei As String, ByVal intland As Integer, ByVal txtLand As String, ByVal fGrS As Integer) As Integer
 
         Dim streckenliste As New List(Of TStrecke), verlaufliste As New List(Of TVerlauf)
-        Dim nichtbenutzt As New List(Of String), belegteliste As New List(Of String)
-        Dim kliste As New List(Of Integer), knotenliste As New List(Of String)
+        Dim belegteliste As New List(Of String)
+        Dim kliste As New List(Of Integer)
         Dim gelieferteDatei As String = linDatei & ".g.txt"
         Dim verlauf As TVerlauf
         Dim strecke As TStrecke, strecke1 As TStrecke, strecke2 As TStrecke
@@ -123,7 +123,6 @@ Partial Public Class FrmMain
             ' an entry whose kennung holds "1" or "2". Clearing pkz2 makes the first point of the
             ' line pair with an empty start.
             If verlauf.art.IndexOf("*") = 0 Then
-                knotenliste.Add("*")
                 zähler = 0
                 pkz1 = "" : pkz2 = "" : pkz2alt = ""
                 hoehe = 0

@@ -16,13 +16,9 @@ Partial Public Class FrmMain
     Function Rohdatenliste(ByVal errDatei As String, ByVal ergDatei As String, ByVal datDatei As String, ByVal schDatei As String, ByVal intland As Integer, ByVal txtLand As String) As Integer
 
         Dim kl As New List(Of TStrecke)
-        Dim fl As New List(Of String)
         Dim txt As String = ""
         Dim fehlerliste As New List(Of String)
         Dim kli As New List(Of Integer)
-        Dim wegsum As Integer
-        Dim slaenge As Integer
-        Dim ptemp As Integer
         Dim anzahlStrecken As Integer
         Dim kz As Boolean, kza As Boolean
         Dim fgr As Integer
@@ -73,9 +69,6 @@ Partial Public Class FrmMain
         nrd = 0
         kz = False
         kza = False
-        slaenge = 0
-        ptemp = 0
-        wegsum = 0
         fgr = 0
         ttemp = 0
         diff = 0.0

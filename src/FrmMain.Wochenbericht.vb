@@ -3,10 +3,7 @@ Partial Public Class FrmMain
 
   Public Function Wochenbericht(errDatei As String, datDatei As String, schDatei As String) As Integer
     Dim arliste As New List(Of TStrecke)            '! Liste der Strecken
-    Dim beobliste As New List(Of String)
     Dim arbliste As New List(Of String)             '! Liste der Arbeiten, Beobachter und Linien
-    Dim befliste As New List(Of String)
-    Dim tagliste As New List(Of TMesstag)
 
     Dim str As New TStrecke                         '! aktuelle Strecke
     Dim partner As New TStrecke

@@ -74,14 +74,6 @@ Public Module modGlobal
     End Structure
 
     ''' <summary>
-    ''' One measuring day of the weekly report.
-    ''' </summary>
-    Structure TMesstag
-        Public datumstr As String
-        Public tag As String
-    End Structure
-
-    ''' <summary>
     ''' Program options, kept in section [Optionen] of Zalvetix.ini.
     ''' </summary>
     Public Class TOptionen
