@@ -476,8 +476,8 @@ Partial Public Class FrmMain
 
     Function StreckenVergleich(ByVal str1 As TStrecke, ByVal str2 As TStrecke, ByRef diff As Double, ByRef weg As Double, ByVal land As Integer, ByRef fgr As Integer, ByRef ws As Double, ByRef min As Double, ByRef max As Double, ByRef ok As Boolean, ByRef summePaare As Integer, ByRef summeHaelfte1 As Integer, ByRef summeHaelfte2 As Integer, ByRef summeDrittel1 As Integer, ByRef summeDrittel2 As Integer, ByRef summeDrittel3 As Integer, ByRef summeFehler As Integer) As Integer
         Dim r As Integer = 0
-        Dim minbereich As Double = 0
-        Dim maxbereich As Double = 0
+        Dim mitte As Double = 0
+        Dim viertelbreite As Double = 0
         Dim drittel As Double = 0
 
         ws = 0
@@ -535,17 +535,17 @@ Partial Public Class FrmMain
                 ' Centre and quarter width of the tolerance range. With min = -20 and max = 20,
                 ' the inner half is -10 to 10, the inner third is -6.67 to 6.67 and the middle
                 ' third reaches out to ±13.33.
-                minbereich = (min + max) / 2
-                maxbereich = Math.Abs((max - min) / 4)
-                If ws > minbereich - maxbereich And ws < minbereich + maxbereich Then
+                mitte = (min + max) / 2
+                viertelbreite = Math.Abs((max - min) / 4)
+                If ws > mitte - viertelbreite And ws < mitte + viertelbreite Then
                     summeHaelfte1 += 1
                 Else
                     summeHaelfte2 += 1
                 End If
                 drittel = Math.Abs((max - min) / 6)
-                If ws > minbereich - drittel And ws < minbereich + drittel Then
+                If ws > mitte - drittel And ws < mitte + drittel Then
                     summeDrittel1 += 1
-                ElseIf ws > minbereich - drittel * 2 And ws < minbereich + drittel * 2 Then
+                ElseIf ws > mitte - drittel * 2 And ws < mitte + drittel * 2 Then
                     summeDrittel2 += 1
                 Else
                     summeDrittel3 += 1

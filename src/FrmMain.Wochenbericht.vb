@@ -8,8 +8,8 @@ Partial Public Class FrmMain
     Dim str As New TStrecke                         '! aktuelle Strecke
     Dim partner As New TStrecke
     Dim s As String                                 '! aktuelle Zeile
-    Dim code As String
-    Dim name As String
+    Dim beobachter As String
+    Dim stelle As String
     Dim akt As Integer
 
     Dim mittelweg As Double
@@ -104,15 +104,15 @@ Partial Public Class FrmMain
 
     druckBeob = True
     For Each nummer As String In arbliste
-      code = Schltab_Beobachter_Text(sliste, CInt(nummer)).Trim()
-      name = Schltab_Beobachter_Stelle_Text(sliste, CInt(nummer)).Trim()
+      beobachter = Schltab_Beobachter_Text(sliste, CInt(nummer)).Trim()
+      stelle = Schltab_Beobachter_Stelle_Text(sliste, CInt(nummer)).Trim()
       akt = CInt(nummer)
       ' Only the first observer line carries the "Beobachter:" label. The rest are indented to the
       ' same column.
       If druckBeob Then
-        fliste.Add("Beobachter:                    " & akt.ToString("0000") & " = " & code & " (" & name & ")")
+        fliste.Add("Beobachter:                    " & akt.ToString("0000") & " = " & beobachter & " (" & stelle & ")")
       Else
-        fliste.Add("                               " & akt.ToString("0000") & " = " & code & " (" & name & ")")
+        fliste.Add("                               " & akt.ToString("0000") & " = " & beobachter & " (" & stelle & ")")
       End If
       druckBeob = False
     Next

@@ -232,7 +232,7 @@ Public Class FrmUniform
 
         Dim qtr As StreamReader = New System.IO.StreamReader(qdatei)
         Dim qzeile As String = ""
-        Dim zeilecurr As String = Space(99)
+        Dim zeilevorher As String = Space(99)
 
         Dim nrstrecken As Integer = -1              'Streckenzähler
         Dim nrstaende As Integer = -1               'Anzahl Stände
@@ -397,7 +397,7 @@ Public Class FrmUniform
                             ' repeated reading. Stepping back one slot makes it overwrite the
                             ' earlier reading instead of opening a new pair. The previous line is
                             ' compared only when it is long enough to hold columns 32..34.
-                            If zeilecurr.Length > 34 AndAlso qzeile.Substring(32, 3) = zeilecurr.Substring(32, 3) Then
+                            If zeilevorher.Length > 34 AndAlso qzeile.Substring(32, 3) = zeilevorher.Substring(32, 3) Then
                                 nrablesungen = nrablesungen - 1
                             End If
 
@@ -432,7 +432,7 @@ Public Class FrmUniform
 
                 End If
 
-                zeilecurr = qzeile
+                zeilevorher = qzeile
             Loop Until qzeile Is Nothing
 
             ' This mirrors the "83" branch for the last strecke. A file without any "83" record
@@ -471,7 +471,7 @@ Public Class FrmUniform
 
         Dim qtr As StreamReader = New System.IO.StreamReader(qdatei)
         Dim qzeile As String = ""
-        Dim zeilecurr As String = Space(99)
+        Dim zeilevorher As String = Space(99)
 
         Dim nrstrecken As Integer = -1              'Streckenzähler
         Dim nrstaende As Integer = -1               'Anzahl Stände
@@ -563,8 +563,8 @@ Public Class FrmUniform
 
                             ' The previous line is compared only when it is long enough to hold
                             ' columns 32..34.
-                            If zeilecurr.Length > 47 Then
-                                If qzeile.Substring(32, 3) = zeilecurr.Substring(32, 3) Then
+                            If zeilevorher.Length > 47 Then
+                                If qzeile.Substring(32, 3) = zeilevorher.Substring(32, 3) Then
                                     nrablesungen = nrablesungen - 1
                                 End If
                             End If
@@ -601,7 +601,7 @@ Public Class FrmUniform
 
                 End If
 
-                zeilecurr = qzeile
+                zeilevorher = qzeile
             Loop Until qzeile Is Nothing
 
             nrstrecken = nrstrecken + 1
@@ -1009,7 +1009,6 @@ Public Class FrmUniform
 
         Dim qtr As StreamReader = New System.IO.StreamReader(qdatei)
         Dim qzeile As String = ""
-        Dim zeilecurr As String = Space(99)
 
         ' The line layout: 1 after "Zugbeginn" at column 21, 2 after "Zugbeginn" at column 8, and 0
         ' after "Zugende". Headers and readings are parsed only while it is 1 or 2.
