@@ -1015,7 +1015,7 @@ Public Class FrmUniform
         Dim zugformat As Integer = 0                ' aktuelle vorwärts/rückwärts
         ' Counts the strecken closed by "Zugende". It becomes their number in the output, starting
         ' at 1.
-        Dim nrstrecken As Integer = 0                ' Streckenzähler
+        Dim nrstrecken As Integer = 0               ' Streckenzähler
         ' Zero-based index of the last stand in the current strecke. Standzuordnung uses its
         ' parity to choose the reading order.
         Dim nrstaende As Integer = -1               ' Anzahl Vertikalloops
